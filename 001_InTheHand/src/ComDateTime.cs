@@ -1,0 +1,42 @@
+using System;
+
+namespace InTheHand
+{
+    public sealed class ComDateTime
+    {
+        private ComDateTime()
+        { }
+        //In .NET an empty date is the lowest date possible so we need to build this in
+        //otherwise OA calls to stuff with empty dates fails horribly
+        public static double ToOADate(DateTime dt)
+        {
+            System.DateTime MinDate = new DateTime(100, 1, 1);
+            // DateTime.MinValue maps to this sentinel, and FromOADate maps it back, so empty dates
+            // round-trip.
+            if (dt == DateTime.MinValue)
+                return 949998d;
+            // Any date before year 100 other than MinValue cannot be expressed and throws.
+            if (dt < MinDate)
+                throw new OverflowException("The value of this instance cannot be represented as an OLE Automation Date. Dates must be greater than 01/01/100 00:00");
+
+            double dtVal = 0.0;
+            System.DateTime dtEmptyDate = new DateTime(1899, 12, 30);
+            // Days since 30 Dec 1899 with the time as a fraction, e.g. 31 Dec 1899 12:00 gives
+            // 1.5.
+            dtVal = (dt - dtEmptyDate).TotalDays;
+            return dtVal;
+        }
+
+        public static System.DateTime FromOADate(double d)
+        {
+            // Reverses the MinValue sentinel written by ToOADate.
+            if (d == 949998d)
+                return DateTime.MinValue;
+            System.DateTime date1 = new DateTime(1899, 12, 30);
+            // Negative values go before 30 Dec 1899; values too large for DateTime make AddDays
+            // throw.
+            date1 = date1.AddDays(d);
+            return date1;
+        }
+    }
+}
