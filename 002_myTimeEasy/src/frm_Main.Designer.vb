@@ -15,7 +15,7 @@ Partial Class frm_Main
     Friend WithEvents advL_timeSheet As Resco.Controls.AdvancedList
     Friend WithEvents imgList_advList16 As System.Windows.Forms.ImageList
     Friend WithEvents cmdAdvL_MonthSelect As OpenNETCF.Windows.Forms.ButtonEx
-    Friend WithEvents pbxLogo As System.Windows.Forms.PictureBox
+    Friend WithEvents pbxLogo As New System.Windows.Forms.PictureBox
     Friend WithEvents cmdZeit As OpenNETCF.Windows.Forms.ButtonEx
     Friend WithEvents cmdPlanIst As OpenNETCF.Windows.Forms.ButtonEx
     Friend WithEvents cmdNew_Header As OpenNETCF.Windows.Forms.ButtonEx
@@ -29,7 +29,7 @@ Partial Class frm_Main
     Friend WithEvents imgList24 As System.Windows.Forms.ImageList
     Friend WithEvents imgLst_Menu As System.Windows.Forms.ImageList
     Friend WithEvents SoundPlayer1 As OpenNETCF.Windows.Forms.SoundPlayer
-    Friend WithEvents lblLoad As System.Windows.Forms.Label
+    Friend WithEvents lblLoad As New System.Windows.Forms.Label
     Friend WithEvents cmdCancel As OpenNETCF.Windows.Forms.ButtonEx
     Friend WithEvents cmdSave As OpenNETCF.Windows.Forms.ButtonEx
     Friend WithEvents detViewEditData As Resco.Controls.DetailView
@@ -825,7 +825,7 @@ Partial Class frm_Main
         Me.pnlEditData.Location = New System.Drawing.Point(752, 40)
         Me.pnlEditData.Size = New System.Drawing.Size(200, 112)
         Me.pnlEditData.Visible = False
-        Me.ClientSize = New System.Drawing.Size(1082, 481)
+        Me.ClientSize = New System.Drawing.Size(240, 270)
         Me.Controls.Add(Me.pnlEditData)
         Me.Controls.Add(Me.pnlPlanMonat)
         Me.Controls.Add(Me.advl_Plan)

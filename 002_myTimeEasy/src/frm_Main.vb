@@ -6,12 +6,12 @@
 Public Class frm_Main
 
     Friend imgLst_Icons As System.Windows.Forms.ImageList
-    Private frmTimeNew As frm_TimesheetNew
-    Private frmError As frm_errorDisplay
+    Private frmTimeNew As New frm_TimesheetNew
+    Private frmError As New frm_errorDisplay
     Dim wkMenuIndex As Integer
-    Private int_pW_Plan As int_pW_Data_Plan
-    Private int_pW_Zeit As int_pW_Data_Zeit
-    Dim dset As DataSet
+    Private int_pW_Plan As New int_pW_Data_Plan
+    Private int_pW_Zeit As New int_pW_Data_Zeit
+    Dim dset As New DataSet
     Private tmpTSDate As Date
     Private tmpTsTime As Date
     Private monthlyTotal As Date

@@ -6,8 +6,8 @@ Public Class frm_TimesheetNew
         'Fügen Sie Initialisierungen nach dem Aufruf InitializeComponent() hinzu.
 
     End Sub
-    Private int_pW_Plan As int_pW_Data_Plan
-    Private int_pW_Zeit As int_pW_Data_Zeit
+    Private int_pW_Plan As New int_pW_Data_Plan
+    Private int_pW_Zeit As New int_pW_Data_Zeit
     Public currStartTime As Date
     Public currEndTime As Date
     Private currReminderSpan As System.TimeSpan

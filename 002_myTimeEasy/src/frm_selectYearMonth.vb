@@ -11,7 +11,11 @@ Public Class frm_selectYearMonth
     Dim pnlLocation As Point
     Dim swHelp As Boolean
 
-    Private Sub frm_selectYear_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    Private Sub frm_selectYear_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         toolBar_Control.Visible = True
         toolBar_Control.Enabled = True
@@ -183,7 +187,7 @@ Public Class frm_selectYearMonth
         End Select
     End Sub
 
-    Private Sub frm_selectYearMonth_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub frm_selectYearMonth_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' While help is open, closing the form only hides the help, re-enables the buttons and
         ' releases the toggle. A second close then closes the form.
         If Not swHelp Then
