@@ -153,6 +153,8 @@ Friend Module CeDialect
 
     Private Function ParseDate(s As String) As DateTime
         Dim d As DateTime
+        ' the end of the day, as the time lists offer it, is the next day's midnight
+        If s.Trim() = "24:00" Then Return New DateTime(1900, 1, 2)
         If DateTime.TryParse(s.Trim(), Inv, DateTimeStyles.NoCurrentDateDefault, d) Then
             ' a time alone lies on 1900-01-01, as SQL Server Compact stores it
             If d.Date = DateTime.MinValue Then d = New DateTime(1900, 1, 1) + d.TimeOfDay
