@@ -798,6 +798,8 @@ Public Class frm_Main
                     Case 3
                         'Quit
                         Cursor.Current = Cursors.WaitCursor
+                        ' On the desktop Application.Exit raises Closing, which plan mode cancels.
+                        swtCoreSystem = coreSystemType.zeiterfassung
                         Application.Exit()
                 End Select
             Case 2
@@ -1022,6 +1024,8 @@ Public Class frm_Main
         Me.cmdDuplicate_Header.Image = imgList_advList16.Images(3)
         Me.cmdDuplicate_Header.Visible = True
         Me.mwLbl_AdvlHeader.Text = int_pW_LanguageText.getMessage("mwLbl_AdvlHeaderPlan") & " " & Format(actDate, "y")
+        ' The plan list takes the place of the time list, below the buttons and the header.
+        Me.advlLocation = Me.advL_timeSheet.Location
         Me.advl_Plan.Location = Me.advlLocation
         Me.advl_Plan.Visible = True
         Me.advl_Plan.BringToFront()
@@ -1117,6 +1121,9 @@ Public Class frm_Main
         Me.pnlPlanMonat.Location = Me.pnlLocation
         Me.pnlPlanMonat.Visible = True
         Me.pnlPlanMonat.BringToFront()
+        ' On the desktop the toolbar lies in the form under the panels; OK and Cancel go on top.
+        Me.mainToolBar.Dock = DockStyle.Bottom
+        Me.mainToolBar.BringToFront()
     End Sub
     Public Function insertPlan(ByVal wkDate As Date) As Boolean
         Dim cmd, cmd1 As SqlServerCe.SqlCeCommand
@@ -1286,6 +1293,7 @@ Public Class frm_Main
                 Me.MainMenu1.MenuItems(3).Enabled = True
 
                 Me.pnlPlanMonat.Visible = False
+                Me.mainToolBar.SendToBack()
                 swtToolbar = tbarType.help
                 Me.setToolbar()
                 ' Returning from the plan panel never closes the form.

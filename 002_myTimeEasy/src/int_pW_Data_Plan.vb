@@ -124,10 +124,9 @@ Public Class int_pW_Data_Plan
                 End Try
 
                 tmpDateItem = CType(frmMain.dtlvPlanEdit.Items("fldPlanzeit").Text, DateTime)
-                ' Both strings convert to times on the same base date, so the subtraction leaves
-                ' only hours. Example: last booking "9:00" and target "8:00" give 01:00.
-                tmpDiffTSpan = CType(wkPlan, DateTime)
-                wkTimeSpan = CType(tmpDiffTSpan.Subtract(tmpDateItem), TimeSpan)
+                ' The difference is the counted sum minus the target, as updatePlanDaten stores it.
+                ' Example: bookings 6:00 + 3:00 against target "8:00" give 01:00.
+                wkTimeSpan = wkTimeSpanPlan.Subtract(tmpDateItem.TimeOfDay)
 
                 Try
                     sSQL = "INSERT INTO tblDayPlan ("
