@@ -322,7 +322,6 @@ Public Class frm_Main
                             ' deleteDayPosition matches on.
                             Me.deleteDayPosition(e.DataRow(0))
                             int_pW_Zeit.updateTag(e.DataRow(0))
-                        End If
                         ' After the delete the list has been reloaded and collapsed, so the
                         ' selected day is expanded again. If the day itself was deleted there may
                         ' be no selected row, hence the Try.
@@ -330,7 +329,7 @@ Public Class frm_Main
                             Me.openPosition(Me.advL_timeSheet.DataRows.IndexOf(Me.advL_timeSheet.SelectedRow), Me.advL_timeSheet.SelectedRow.Item(0))
                         Catch ex As Exception
                         End Try
-
+                        End If
 
                     Case "LadvImgUpdate"
                         Cursor.Current = Cursors.WaitCursor
