@@ -971,6 +971,8 @@ Public Class frm_Main
     ''' </summary>
     Private Sub newPosition()
         Dim results As DialogResult
+        ' A refused save leaves the entry's times in wkFrom and wkTo; Cancel goes back to the shown month.
+        Dim shownFrom As Date = wkFrom, shownTo As Date = wkTo
         Cursor.Current = Cursors.WaitCursor
         results = Me.frmTimeNew.ShowDialog()
 
@@ -986,6 +988,8 @@ Public Class frm_Main
                 setAdvlHeader()
             ' Cancel also reloads, which rebuilds the list and collapses expanded entries.
             Case DialogResult.Cancel
+                wkFrom = shownFrom
+                wkTo = shownTo
                 loadTimesheet()
         End Select
     End Sub

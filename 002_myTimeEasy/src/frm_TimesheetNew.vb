@@ -109,6 +109,9 @@ Public Class frm_TimesheetNew
         Me.toolBar_Control.ImageList = imgLst_Icons
         Me.imgLst_Icons.Images.Add(GetIcon("help2"))
         Me.toolBar_Control.Buttons.Item(2).ImageIndex = 2
+        ' On the desktop the toolbar lies in the form under the panels; OK and Cancel go on top.
+        Me.toolBar_Control.Dock = DockStyle.Bottom
+        Me.toolBar_Control.BringToFront()
 
     End Sub
 
