@@ -52,6 +52,9 @@ Public Class frm_CategorysNew
         DirectCast(advl_Choice.Templates(2).CellTemplates(3), ImageCell).ImageList = frmMain.imgList_advList16
         DirectCast(advl_Choice.Templates(2).CellTemplates(4), ImageCell).ImageList = frmMain.imgList_advList16
         DirectCast(advl_Choice.Templates(2).CellTemplates(6), ImageCell).ImageList = frmMain.imgList_advList16
+        ' The editor's optional part goes below its "optional data" header, the default button on its check box.
+        pnlLocationEdit = New Point(0, 76)
+        cmdLocationEdit = New Point(95, 88)
 
         prepareButtons()
         setColor()
