@@ -108,6 +108,9 @@ Partial Public Class frm_Help
 
         Me.mainToolBar.Visible = True
 
+        ' On the desktop the toolbar lies in the form under the panels; it goes on top, at the bottom.
+        Me.mainToolBar.Dock = DockStyle.Bottom
+        Me.mainToolBar.BringToFront()
     End Sub
 
     Private Sub mainToolBar_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles mainToolBar.ButtonClick

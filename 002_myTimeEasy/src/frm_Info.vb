@@ -235,6 +235,9 @@ Partial Public Class frm_Info
 
             Me.mainToolBar.Visible = True
         End If
+        ' On the desktop the toolbar lies in the form under the panels; it goes on top, at the bottom.
+        Me.mainToolBar.Dock = DockStyle.Bottom
+        Me.mainToolBar.BringToFront()
     End Sub
 #End Region
 

@@ -825,7 +825,7 @@ Partial Class frm_Main
         Me.pnlEditData.Location = New System.Drawing.Point(752, 40)
         Me.pnlEditData.Size = New System.Drawing.Size(200, 112)
         Me.pnlEditData.Visible = False
-        Me.ClientSize = New System.Drawing.Size(240, 270)
+        Me.ClientSize = New System.Drawing.Size(240, 298)
         Me.Controls.Add(Me.pnlEditData)
         Me.Controls.Add(Me.pnlPlanMonat)
         Me.Controls.Add(Me.advl_Plan)

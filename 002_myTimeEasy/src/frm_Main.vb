@@ -595,6 +595,9 @@ Public Class frm_Main
                 End If
 
         End Select
+        ' On the desktop the toolbar lies in the form under the panels; it goes on top, at the bottom.
+        Me.mainToolBar.Dock = DockStyle.Bottom
+        Me.mainToolBar.BringToFront()
     End Sub
 
     Private Sub sysMenuFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles sysMenuFile.Click

@@ -123,6 +123,9 @@ Public Class frm_Stats
         mainToolBar.Buttons().Item(1).Style = ToolBarButtonStyle.ToggleButton
 
         mainToolBar.Visible = True
+        ' On the desktop the toolbar lies in the form under the panels; it goes on top, at the bottom.
+        mainToolBar.Dock = DockStyle.Bottom
+        mainToolBar.BringToFront()
     End Sub
 
     Private Sub setValues()

@@ -152,6 +152,9 @@ Public Class frm_selectYearMonth
 
         End Select
 
+        ' On the desktop the toolbar lies in the form under the panels; it goes on top, at the bottom.
+        toolBar_Control.Dock = DockStyle.Bottom
+        toolBar_Control.BringToFront()
     End Sub
     Private Sub ToolBar1_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles toolBar_Control.ButtonClick
         Select Case activePanel
