@@ -74,7 +74,8 @@ Public Class frm_Database
         Dim itemcbx As Resco.Controls.ItemComboBox = CType(detView.Items("cbxLocation"), Resco.Controls.ItemComboBox)
         With itemcbx
             .Clear()
-            StrTemp = "\My Documents"
+            ' "\My Documents" on the device; the home folder under Mono
+            StrTemp = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
             .Add(StrTemp)
             StrTemp = "\" & int_pW_LanguageText.getMessage("lbl_ProgramDirectory")
             .Add(StrTemp)
@@ -177,6 +178,9 @@ Public Class frm_Database
         mainToolBar.Buttons(2).Style = ToolBarButtonStyle.ToggleButton
 
         'Show toolbar
+        ' On the desktop the toolbar lies in the form under the panels; it goes on top, at the bottom.
+        mainToolBar.Dock = DockStyle.Bottom
+        mainToolBar.BringToFront()
         mainToolBar.Visible = True
 
     End Sub
@@ -360,15 +364,16 @@ Public Class frm_Database
             Dim files() As FileInfo
             files = dirInfo.GetFiles("*.sdf")
             Dim intCount As Integer = files.GetUpperBound(0)
+            ' Bare names, as FileInfo.ToString gives them on the device (Mono gives full paths).
             For intLoop As Integer = 0 To intCount
                 If dirInfo.FullName = AppPath() Then
                     If files.GetValue(intLoop).ToString = "db_myTime.sdf" Then
                         Continue For
                     Else
-                        itemcbx.Add(files.GetValue(intLoop))
+                        itemcbx.Add(files(intLoop).Name)
                     End If
                 Else
-                    itemcbx.Add(files.GetValue(intLoop))
+                    itemcbx.Add(files(intLoop).Name)
                 End If
             Next
 

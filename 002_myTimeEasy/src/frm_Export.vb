@@ -94,6 +94,9 @@ Public Class frm_Export
         ' closes.
         Me.mainToolbar.Buttons(1).Style = ToolBarButtonStyle.ToggleButton
 
+        ' On the desktop the toolbar lies in the form under the panels; it goes on top, at the bottom.
+        Me.mainToolbar.Dock = DockStyle.Bottom
+        Me.mainToolbar.BringToFront()
         Me.mainToolbar.Visible = True
 
     End Sub

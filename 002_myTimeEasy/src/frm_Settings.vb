@@ -92,6 +92,9 @@ Public Class frm_Settings
         mainToolBar.Buttons(2).ImageIndex = 2
         mainToolBar.Buttons(2).Style = ToolBarButtonStyle.ToggleButton
 
+        ' On the desktop the toolbar lies in the form under the panels; it goes on top, at the bottom.
+        mainToolBar.Dock = DockStyle.Bottom
+        mainToolBar.BringToFront()
         mainToolBar.Visible = True
 
     End Sub
