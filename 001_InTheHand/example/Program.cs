@@ -12,7 +12,7 @@ namespace InTheHand.Example
     /// The native class "CeStub.Value": IUnknown's three slots, then the getter (offset 12) and
     /// setter (offset 16) of an int property.
     /// </summary>
-    class ValueObject : ComObject
+    public class ValueObject : ComObject
     {
         public ValueObject(string progid) : base(progid) { }
         public ValueObject(Guid clsid) : base(clsid) { }

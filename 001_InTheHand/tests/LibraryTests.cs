@@ -1,5 +1,6 @@
 using System;
 using InTheHand;
+using InTheHand.Example;
 using InTheHand.Runtime.InteropServices;
 using InTheHand.Win32;
 using Xunit;
@@ -8,27 +9,6 @@ using VarEnum = InTheHand.Runtime.InteropServices.VarEnum;
 
 namespace InTheHand.Tests
 {
-    /// <summary>
-    /// The native class "CeStub.Value": IUnknown, then an int property's getter (offset 12) and
-    /// setter (offset 16).
-    /// </summary>
-    class ValueObject : ComObject
-    {
-        public ValueObject(string progid) : base(progid) { }
-        public ValueObject(Guid clsid) : base(clsid) { }
-
-        public Guid Clsid { get { return mClsid; } }
-        public IntPtr Pointer { get { return mPointer; } }
-        public int AddReference() { return AddRef(); }
-        public IntPtr Query(Guid iid) { return QueryInterface(iid); }
-
-        public int Value
-        {
-            get { return (int)PropertyGet(12, VarEnum.VT_I4); }
-            set { PropertySet(16, VarEnum.VT_I4, value); }
-        }
-    }
-
     public class LibraryTests
     {
         static readonly Guid IID_IUnknown = new Guid("00000000-0000-0000-C000-000000000046");
