@@ -22,8 +22,11 @@ namespace InTheHand
             double dtVal = 0.0;
             System.DateTime dtEmptyDate = new DateTime(1899, 12, 30);
             // Days since 30 Dec 1899 with the time as a fraction, e.g. 31 Dec 1899 12:00 gives
-            // 1.5.
+            // 1.5. Before it the whole part counts the days back and the time of day stays a positive
+            // fraction, e.g. 29 Dec 1899 06:00 gives -1.25.
             dtVal = (dt - dtEmptyDate).TotalDays;
+            if (dtVal < 0)
+                dtVal = (dt.Date - dtEmptyDate).TotalDays - dt.TimeOfDay.TotalDays;
             return dtVal;
         }
 
@@ -33,9 +36,9 @@ namespace InTheHand
             if (d == 949998d)
                 return DateTime.MinValue;
             System.DateTime date1 = new DateTime(1899, 12, 30);
-            // Negative values go before 30 Dec 1899; values too large for DateTime make AddDays
-            // throw.
-            date1 = date1.AddDays(d);
+            // Negative values go before 30 Dec 1899: their whole part counts the days back and their
+            // fraction is the time of day. Values too large for DateTime make AddDays throw.
+            date1 = d < 0 ? date1.AddDays(Math.Truncate(d)).AddDays(-(d % 1)) : date1.AddDays(d);
             return date1;
         }
     }

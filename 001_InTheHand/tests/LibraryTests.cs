@@ -22,6 +22,15 @@ namespace InTheHand.Tests
         }
 
         [Fact]
+        public void L1_DateBefore1899KeepsItsTimeOfDayAsAPositiveFraction()
+        {
+            DateTime date = new DateTime(1776, 7, 4, 18, 0, 0);
+            Assert.Equal(-45103.75, ComDateTime.ToOADate(date));
+            Assert.Equal(date, ComDateTime.FromOADate(-45103.75));
+            Assert.Equal(new DateTime(1899, 12, 30, 12, 0, 0), ComDateTime.FromOADate(-0.5));
+        }
+
+        [Fact]
         public void L1_MinValueIsASentinelAndEarlierYearsOverflow()
         {
             Assert.Equal(949998d, ComDateTime.ToOADate(DateTime.MinValue));
