@@ -455,7 +455,7 @@ Partial Class frm_CategorysNew
         '
         'frm_CategorysNew
         '
-        Me.ClientSize = New System.Drawing.Size(240, 270)
+        Me.ClientSize = New System.Drawing.Size(240, 298)
         Me.Controls.Add(Me.pnlChoice)
         Me.Controls.Add(Me.pnlInsertChoice)
         Me.Controls.Add(Me.pnlCustomer)

@@ -61,6 +61,7 @@ Public Class frm_CategorysNew
         setText()
         regionalSettings()
         prepareChoice()
+        activePanel = "pnlChoice"
         setToolbar(activePanel)
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 
@@ -691,7 +692,6 @@ Public Class frm_CategorysNew
 
         pnlInsertChoice.Location = New Point(0, 0)
         pnlInsertChoice.BringToFront()
-        toolBar_Control.Visible = False
         setToolbar(activePanel)
 
         inputPanel.Enabled = True

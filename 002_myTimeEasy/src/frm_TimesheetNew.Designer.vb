@@ -160,7 +160,7 @@ Partial Class frm_TimesheetNew
         Me.dtlV_Duplicate.LabelWidth = 125
         Me.dtlV_Duplicate.Location = New System.Drawing.Point(0, 2)
         Me.dtlV_Duplicate.Size = New System.Drawing.Size(240, 81)
-        Me.ClientSize = New System.Drawing.Size(610, 424)
+        Me.ClientSize = New System.Drawing.Size(240, 268)
         Me.Controls.Add(Me.pnlDuplicateDay)
         Me.Controls.Add(Me.pnlTimesheetNew)
         Me.Controls.Add(Me.toolBar_Control)

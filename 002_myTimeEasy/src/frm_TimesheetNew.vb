@@ -52,7 +52,7 @@ Public Class frm_TimesheetNew
     End Sub
     Private Sub setText()
         Select Case modMain.swtAction
-            Case 0
+            Case 0, 3
                 Me.mwLbl_TimesheetNewHeader.Text = modMain.int_pW_LanguageText.getMessage("mwLbl_TimesheetNewHeaderIns")
             Case 1
                 Me.mwLbl_TimesheetNewHeader.Text = modMain.int_pW_LanguageText.getMessage("mwLbl_TimesheetNewHeaderEdit")
@@ -224,12 +224,13 @@ Public Class frm_TimesheetNew
 
     ''' <summary>
     ''' Leaving the From item (index 0) in new or duplicate modes resets To to From + 1 hour, which
-    ''' overwrites the defaults set on load. In edit mode To is kept.
+    ''' overwrites the defaults set on load. In edit mode To is kept. On the desktop a click on the
+    ''' toolbar takes the focus too; that is no move to another item, so To stays as shown.
     ''' </summary>
     Private Sub dtlV_newTime_ItemLostFocus(ByVal sender As Object, ByVal e As Resco.Controls.ItemEventArgs) Handles dtlV_newTime.ItemLostFocus
         Dim iHours As Double = 1
         Dim newDate As Date
-        If e.Index = 0 Then
+        If e.Index = 0 AndAlso Me.ActiveControl IsNot toolBar_Control Then
             Select Case modMain.swtAction
                 Case 0, 2, 3  ' New or duplicate entry
                     newDate = CDate(dtlV_newTime.Items("DateTimeFrom").Text)
@@ -272,6 +273,7 @@ Public Class frm_TimesheetNew
                         If updatePosition(UpdateAutoID) Then
                             modMain.actPosDateFrom = CDate(dtlV_newTime.Items("DateTimeFrom").Text)
                             int_pW_Zeit.updateTag(CDate(dtlV_newTime.Items("DateTimeFrom").Text))
+                            swtInsert = True
                         Else
                             dtlV_newTime.Items("DateTimeFrom").Text = CStr(modMain.actPosDateFrom)
                             dtlV_newTime.Items("DateTimeTo").Text = CStr(modMain.actPosDateTo)
@@ -292,7 +294,7 @@ Public Class frm_TimesheetNew
                 End Select
         End Select
         ' The form closes only when swtInsert is True. The Cancel button sets it, and so do a
-        ' successful insert and a successful day copy.
+        ' successful insert, a saved edit and a successful day copy.
         If swtInsert = False Then
             e.Cancel = True
         Else

@@ -150,7 +150,7 @@ Partial Class frm_selectYearMonth
         '
         'frm_selectYear
         '
-        Me.ClientSize = New System.Drawing.Size(794, 424)
+        Me.ClientSize = New System.Drawing.Size(240, 298)
         Me.Controls.Add(Me.pnlHelp_SelectDate)
         Me.Controls.Add(Me.pnlSelect)
         Me.Controls.Add(Me.toolBar_Control)

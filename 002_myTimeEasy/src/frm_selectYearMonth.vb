@@ -22,6 +22,7 @@ Public Class frm_selectYearMonth
         setColor()
         setText()
         regionalSettings()
+        activePanel = "pnlSelect"
         setToolbar(activePanel)
         Call prepareAdvl()
         Cursor.Current = Cursors.Default
@@ -148,7 +149,7 @@ Public Class frm_selectYearMonth
 
                 toolBar_Control.ImageList = imgLst_Icons
                 imgLst_Icons.Images.Add(GetIcon("help2"))
-                toolBar_Control.Buttons(1).ImageIndex = 2
+                toolBar_Control.Buttons(2).ImageIndex = 1
 
         End Select
 
@@ -174,6 +175,7 @@ Public Class frm_selectYearMonth
                             ' select panel. It is moved here before it is shown.
                             pnlHelp_SelectDate.Location = pnlLocation
                             pnlHelp_SelectDate.Visible = True
+                            pnlHelp_SelectDate.BringToFront()
                             ToolBarButton1.Enabled = False
                             ToolBarButton2.Enabled = False
                         End If

@@ -112,6 +112,39 @@ Public Class CategoryStatsTests
     End Sub
 
     <Fact>
+    Public Sub TheListsToolbarActsAtOnce_NewOpensTheEditor()
+        OnUi(Sub()
+                 StartFresh()
+                 Dim editorOpened As Boolean
+                 OpenCategories(1, Sub(c)
+                                       TapToolbar(c.toolBar_Control, 1)
+                                       editorOpened = c.pnlInsertChoice.Visible
+                                       TapToolbar(c.toolBar_Control, 0)
+                                       TapToolbar(c.toolBar_Control, 0)
+                                   End Sub)
+                 Assert.True(editorOpened)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheEditorShowsItsToolbar_CancelGoesBackToTheListWithoutSaving()
+        OnUi(Sub()
+                 StartFresh()
+                 OpenCategories(0, Sub(c)
+                                       Tap(c.cmdChoiceNew)
+                                       Assert.True(c.toolBar_Control.Visible)
+                                       Assert.Same(c.toolBar_Control, c.GetChildAtPoint(New Point(10, c.ClientSize.Height - 5)))
+                                       c.mwTxtChoiceNewValue.Text = "Zeta GmbH"
+                                       TapToolbar(c.toolBar_Control, 0)
+                                       Assert.False(c.pnlInsertChoice.Visible)
+                                       Assert.Equal("Demo Corp.,Example Inc.,My Company*,Sample Ltd.", Names(c))
+                                       c.Close()
+                                   End Sub)
+                 Assert.Equal(4, CInt(StartTests.Scalar("select count(*) from tblKunden")))
+             End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TheDefaultEntryIsNotDeleted()
         OnUi(Sub()
                  StartFresh()

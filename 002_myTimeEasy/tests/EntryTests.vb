@@ -59,11 +59,13 @@ Public Class EntryTests
     End Sub
 
     ''' <summary>Presses OK; a dialog the program keeps open (its Closing cancelled, which sets
-    ''' DialogResult back to None) is left with Cancel.</summary>
-    Private Shared Sub OkThenCancel(ByVal d As frm_TimesheetNew)
+    ''' DialogResult back to None) is left with Cancel. Returns whether OK closed it.</summary>
+    Private Shared Function OkThenCancel(ByVal d As frm_TimesheetNew) As Boolean
         TapToolbar(d.toolBar_Control, 1)
-        If d.DialogResult = DialogResult.None Then TapToolbar(d.toolBar_Control, 0)
-    End Sub
+        If d.DialogResult <> DialogResult.None Then Return True
+        TapToolbar(d.toolBar_Control, 0)
+        Return False
+    End Function
 
     ''' <summary>Picks the named row in the category list, as a tap on its name does.</summary>
     Private Shared Function Pick(ByVal name As String) As Action(Of Form)
@@ -123,13 +125,16 @@ Public Class EntryTests
                  StartFresh()
                  ' the start leaves the 1st (row 1) open on its two entries, 08-12 and 12-17
                  Dim shownFrom, shownTo As Date
+                 Dim header As String = Nothing
                  Dialog(Sub() frmMain.advL_timeSheet.ClickCell(1, "LadvImgInsert"),
                         Sub(d)
+                            header = d.mwLbl_TimesheetNewHeader.Text
                             shownFrom = CDate(d.dtlV_newTime.Items("DateTimeFrom").Value)
                             shownTo = CDate(d.dtlV_newTime.Items("DateTimeTo").Value)
                             d.dtlV_newTime.Items("fldBreak").Text = "00:15"
                             TapToolbar(d.toolBar_Control, 1)
                         End Sub)
+                 Assert.Equal(int_pW_LanguageText.getMessage("mwLbl_TimesheetNewHeaderIns"), header)
                  Assert.Equal(At(1, 17), shownFrom)
                  Assert.Equal(At(1, 19), shownTo)
                  Assert.Equal(4, Entries())
@@ -175,21 +180,43 @@ Public Class EntryTests
     End Sub
 
     <Fact>
+    Public Sub OkOnTheToolbarStoresTheTimesShown_LeavingFromForAnotherItemResetsTo()
+        OnUi(Sub()
+                 StartFresh()
+                 Dim afterLeaving As Date
+                 Dialog(Sub() Tap(frmMain.cmdNew_Header),
+                        Sub(d)
+                            Fill(d, At(10, 8), At(10, 12), "00:00")
+                            d.dtlV_newTime.Items("DateTimeFrom").SetFocus()
+                            d.dtlV_newTime.Items("fldBreak").SetFocus()
+                            afterLeaving = CDate(d.dtlV_newTime.Items("DateTimeTo").Value)
+                            d.dtlV_newTime.Items("DateTimeTo").Value = At(10, 10.5)
+                            ' on the desktop a click on the toolbar takes the focus from the From item
+                            d.dtlV_newTime.Items("DateTimeFrom").SetFocus()
+                            d.toolBar_Control.Select()
+                            TapToolbar(d.toolBar_Control, 1)
+                        End Sub)
+                 Assert.Equal(At(10, 9), afterLeaving)
+                 Assert.Equal("02:30", Scalar("select fldTimeDiff from tblTimeSheet where fldFrom = '" & Format(At(10, 8), "s") & "'"))
+             End Sub)
+    End Sub
+
+    <Fact>
     Public Sub EditEntry_RewritesItAndTheDayTotals()
         OnUi(Sub()
                  StartFresh()
                  ' row 2 is the 1st's entry 08:00-12:00 (My Company's is 12-17)
                  Dim shown As String = Nothing
+                 Dim closedByOk As Boolean
                  Dialog(Sub() frmMain.advL_timeSheet.ClickCell(2, "LadvImgUpdate"),
                         Sub(d)
                             shown = CDate(d.dtlV_newTime.Items("DateTimeFrom").Value).ToString("HH:mm") & "-" & CDate(d.dtlV_newTime.Items("DateTimeTo").Value).ToString("HH:mm") & " " & d.dtlV_newTime.Items("Customer").Text
                             Fill(d, At(1, 7.5), At(1, 11), "00:30")
                             d.dtlV_newTime.Items("description").Text = "Review"
-                            ' the first dialog since the start stays open after a saved edit (Closing waits for
-                            ' swtInsert, which only Cancel or a new entry sets), so Cancel follows
-                            OkThenCancel(d)
+                            closedByOk = OkThenCancel(d)
                         End Sub)
                  Assert.Equal("08:00-12:00 " & int_pW_LanguageText.getMessage("Kunde4Company"), shown)
+                 Assert.True(closedByOk)
                  Assert.Equal(3, Entries())
                  Assert.Equal("03:00|Review", Scalar("select fldTimeDiff || '|' || fldText from tblTimeSheet where fldFrom = '" & Format(At(1, 7.5), "s") & "'"))
                  ' 3:00 + 5:00; the edit rewrites the entry's amount as 0, so 250 is left

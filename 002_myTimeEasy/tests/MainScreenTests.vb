@@ -130,6 +130,27 @@ Public Class MainScreenTests
     End Sub
 
     <Fact>
+    Public Sub MonthPickersToolbar_HelpShowsItsPanel_BackCloses()
+        OnUi(Sub()
+                 StartFresh()
+                 Dim helpOnTop As Boolean
+                 WithDialogs(Sub() Tap(frmMain.cmdAdvL_MonthSelect),
+                             Sub(f)
+                                 Dim p = CType(f, frm_selectYearMonth)
+                                 ' a click on the toggle button pushes it before the toolbar reports the click
+                                 p.ToolBarButton3.Pushed = True
+                                 TapToolbar(p.toolBar_Control, 1)
+                                 helpOnTop = p.pnlHelp_SelectDate.Visible AndAlso p.Controls.GetChildIndex(p.pnlHelp_SelectDate) < p.Controls.GetChildIndex(p.pnlSelect)
+                                 p.ToolBarButton3.Pushed = False
+                                 TapToolbar(p.toolBar_Control, 1)
+                                 TapToolbar(p.toolBar_Control, 0)
+                             End Sub)
+                 Assert.True(helpOnTop)
+                 Assert.Equal(DialogResult.Cancel, frmDateSelect.DialogResult)
+             End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TimeFooterAddsTheMonthsDaysAsDecimalHours_OnlyThoseOfTheMonth()
         OnUi(Sub()
                  StartFresh()
