@@ -168,10 +168,9 @@ Public Class frm_Export
              MessageBoxButtons.OK, MessageBoxIcon.Information, _
              MessageBoxDefaultButton.Button1)
 
-            cmdExport.Visible = False
-
         End If
 
+        cmdExport.Visible = False
         dtlvExport.Items("fldDatum").Text = ""
 
     End Sub

@@ -148,6 +148,23 @@ Public Class FileMenuTests
              End Sub)
     End Sub
 
+    <Fact>
+    Public Sub ExportCancelledInTheSaveDialogAsksForTheMonthAgain()
+        OnUi(Sub()
+                 Start(True)
+                 WithDialogs(Sub() FileMenu(1),
+                             Sub(f)
+                                 Dim ex = CType(f, frm_Export)
+                                 Inside(ex, Sub() Tap(ex.cmdDate),
+                                        Sub(d) Assert.True(CType(d, frm_selectYearMonth).advL_Year.ClickCell(0, "")))
+                                 Inside(ex, Sub() Tap(ex.cmdExport), Sub(s) CType(s.CancelButton, Button).PerformClick())
+                                 Assert.False(ex.cmdExport.Visible)
+                                 Assert.Equal("", ex.dtlvExport.Items("fldDatum").Text)
+                                 TapToolbar(ex.mainToolbar, 0)
+                             End Sub)
+             End Sub)
+    End Sub
+
     ''' <summary>File → Backup/Restore: chooses the action and, for backup and restore, the program folder.</summary>
     Private Shared Sub Database(ByVal action As Integer, ByVal body As Action(Of frm_Database))
         WithDialogs(Sub() FileMenu(2),
