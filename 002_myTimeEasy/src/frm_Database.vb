@@ -367,7 +367,7 @@ Public Class frm_Database
             ' Bare names, as FileInfo.ToString gives them on the device (Mono gives full paths).
             For intLoop As Integer = 0 To intCount
                 If dirInfo.FullName = AppPath() Then
-                    If files.GetValue(intLoop).ToString = "db_myTime.sdf" Then
+                    If files(intLoop).Name = "db_myTimeEasy.sdf" Then
                         Continue For
                     Else
                         itemcbx.Add(files(intLoop).Name)

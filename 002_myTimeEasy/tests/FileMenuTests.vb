@@ -251,6 +251,18 @@ Public Class FileMenuTests
              End Sub)
     End Sub
 
+    <Fact>
+    Public Sub RestoreDoesNotOfferTheLiveDatabase()
+        OnUi(Sub()
+                 Start(True)
+                 Database(1, Sub(f)
+                                 Assert.True(IO.File.Exists(AppPath() & "\db_myTimeEasy.sdf"))
+                                 Assert.DoesNotContain("db_myTimeEasy.sdf", CType(f.detView.Items("cbxFiles"), ItemComboBox).StringData)
+                                 TapToolbar(f.mainToolBar, 0)
+                             End Sub)
+             End Sub)
+    End Sub
+
     ''' <summary>File → Settings: fill sets the fields, then the toolbar button with image 0 (Cancel) or 1 (OK).</summary>
     Private Shared Sub Settings(ByVal fill As Action(Of DetailView), ByVal button As Integer)
         WithDialogs(Sub() FileMenu(0),
