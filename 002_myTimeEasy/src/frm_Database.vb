@@ -221,7 +221,6 @@ Public Class frm_Database
                 'Select restore
             ElseIf CType(e.item, Resco.Controls.ItemComboBox).SelectedIndex = 1 Then
                 GetPaths()
-                fileSearch()
 
                 Me.detView.Items("cbxLocation").Visible = True
                 Me.detView.Items("cbxFiles").Visible = True

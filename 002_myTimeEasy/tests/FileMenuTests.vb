@@ -170,10 +170,7 @@ Public Class FileMenuTests
         WithDialogs(Sub() FileMenu(2),
                     Sub(f)
                         Dim dv = CType(f, frm_Database).detView
-                        ' choosing Restore first searches a location not yet chosen, which the
-                        ' program reports in a message box
-                        Inside(f, Sub() CType(dv.Items("cbxAction"), ItemComboBox).SelectedIndex = action,
-                               If(action = 1, {Press(DialogResult.OK)}, New Action(Of Form)() {}))
+                        CType(dv.Items("cbxAction"), ItemComboBox).SelectedIndex = action
                         If action < 2 Then CType(dv.Items("cbxLocation"), ItemComboBox).SelectedIndex = 1
                         body(CType(f, frm_Database))
                     End Sub)
@@ -248,6 +245,26 @@ Public Class FileMenuTests
                  Assert.Equal(2, frmMain.advL_timeSheet.DataRows.Count)
                  Assert.Equal(2, CDate(frmMain.advL_timeSheet.DataRows(0)(0)).Day)
                  IO.File.Delete(backup)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ChoosingRestoreListsTheBackupsOfTheFirstLocationWithoutAnError()
+        OnUi(Sub()
+                 Start(True)
+                 Dim listed As String() = Nothing
+                 ' chosen inside the dialog's own loop, so a message box it shows is met as unexpected
+                 WithDialogs(Sub() FileMenu(2),
+                             Sub(f)
+                                 Dim dv = CType(f, frm_Database).detView
+                                 f.BeginInvoke(New Action(Sub()
+                                                              CType(dv.Items("cbxAction"), ItemComboBox).SelectedIndex = 1
+                                                              listed = CType(dv.Items("cbxFiles"), ItemComboBox).StringData
+                                                              TapToolbar(CType(f, frm_Database).mainToolBar, 0)
+                                                          End Sub))
+                             End Sub)
+                 Dim home As String = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
+                 Assert.Equal(New IO.DirectoryInfo(home).GetFiles("*.sdf").Select(Function(i) i.Name), listed)
              End Sub)
     End Sub
 
