@@ -113,7 +113,7 @@ Partial Public Class frm_Info
         '
         'frm_Info
         '
-        Me.ClientSize = New System.Drawing.Size(530, 273)
+        Me.ClientSize = New System.Drawing.Size(530, 298)
         Me.Controls.Add(Me.pnlInfo)
         Me.Controls.Add(Me.mainToolBar)
         Me.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Regular)

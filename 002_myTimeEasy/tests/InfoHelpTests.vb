@@ -117,16 +117,21 @@ Public Class InfoHelpTests
                  Dim shown As String() = Nothing
                  Dim afterRefusal As String = Nothing
                  Dim messages As New List(Of String)
+                 ' what a click meets at point p of control c: the version, then OK after the refusal
+                 Dim hit = Function(c As Control, p As Point) info.GetChildAtPoint(info.PointToClient(c.PointToScreen(p)))
+                 Dim met As New List(Of Control)
                  ' Info > Register (unregistered): a key and OK, refused; then an empty key and OK
                  WithDialogs(Sub() Menu(frmMain.sysMenuInfo, 2),
                              Sub(f)
                                  info = CType(f, frm_Info)
                                  shown = {info.lblLicenseInfo.Text, info.lblOwnerName.Text, info.lblVersNr.Text}
+                                 met.Add(hit(info.lblVersNr, New Point(info.lblVersNr.Width \ 2, 10)))
                                  Dim key = info.dtvLicenseKey.Items("dtvtxtLicenseKey")
                                  f.BeginInvoke(New Action(Sub()
                                                               key.Text = "ABCD-1234-EFGH"
                                                               TapToolbar(info.mainToolBar, 1)
                                                               afterRefusal = info.Visible & " " & key.Text
+                                                              met.Add(hit(info.mainToolBar, info.mainToolBar.Buttons(1).Rectangle.Location + New Size(4, 4)))
                                                               key.Text = ""
                                                               TapToolbar(info.mainToolBar, 1)
                                                           End Sub))
@@ -138,6 +143,7 @@ Public Class InfoHelpTests
                  Assert.Equal(1, messages.Count)
                  Assert.Contains("The licence key is not valid.", messages(0))
                  Assert.Equal("True ABCD-1234-EFGH", afterRefusal)
+                 Assert.Equal(New Control() {info.pnlInfo, info.mainToolBar}, met)
                  Assert.Equal(DialogResult.Cancel, info.DialogResult)
                  Assert.True(info.IsDisposed)
              End Sub)
