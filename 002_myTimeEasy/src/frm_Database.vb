@@ -221,7 +221,6 @@ Public Class frm_Database
                 'Select restore
             ElseIf CType(e.item, Resco.Controls.ItemComboBox).SelectedIndex = 1 Then
                 GetPaths()
-                fileSearch()
 
                 Me.detView.Items("cbxLocation").Visible = True
                 Me.detView.Items("cbxFiles").Visible = True
@@ -367,7 +366,7 @@ Public Class frm_Database
             ' Bare names, as FileInfo.ToString gives them on the device (Mono gives full paths).
             For intLoop As Integer = 0 To intCount
                 If dirInfo.FullName = AppPath() Then
-                    If files.GetValue(intLoop).ToString = "db_myTime.sdf" Then
+                    If files(intLoop).Name = "db_myTimeEasy.sdf" Then
                         Continue For
                     Else
                         itemcbx.Add(files(intLoop).Name)

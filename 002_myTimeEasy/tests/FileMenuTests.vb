@@ -148,15 +148,29 @@ Public Class FileMenuTests
              End Sub)
     End Sub
 
+    <Fact>
+    Public Sub ExportCancelledInTheSaveDialogAsksForTheMonthAgain()
+        OnUi(Sub()
+                 Start(True)
+                 WithDialogs(Sub() FileMenu(1),
+                             Sub(f)
+                                 Dim ex = CType(f, frm_Export)
+                                 Inside(ex, Sub() Tap(ex.cmdDate),
+                                        Sub(d) Assert.True(CType(d, frm_selectYearMonth).advL_Year.ClickCell(0, "")))
+                                 Inside(ex, Sub() Tap(ex.cmdExport), Sub(s) CType(s.CancelButton, Button).PerformClick())
+                                 Assert.False(ex.cmdExport.Visible)
+                                 Assert.Equal("", ex.dtlvExport.Items("fldDatum").Text)
+                                 TapToolbar(ex.mainToolbar, 0)
+                             End Sub)
+             End Sub)
+    End Sub
+
     ''' <summary>File → Backup/Restore: chooses the action and, for backup and restore, the program folder.</summary>
     Private Shared Sub Database(ByVal action As Integer, ByVal body As Action(Of frm_Database))
         WithDialogs(Sub() FileMenu(2),
                     Sub(f)
                         Dim dv = CType(f, frm_Database).detView
-                        ' choosing Restore first searches a location not yet chosen, which the
-                        ' program reports in a message box
-                        Inside(f, Sub() CType(dv.Items("cbxAction"), ItemComboBox).SelectedIndex = action,
-                               If(action = 1, {Press(DialogResult.OK)}, New Action(Of Form)() {}))
+                        CType(dv.Items("cbxAction"), ItemComboBox).SelectedIndex = action
                         If action < 2 Then CType(dv.Items("cbxLocation"), ItemComboBox).SelectedIndex = 1
                         body(CType(f, frm_Database))
                     End Sub)
@@ -231,6 +245,38 @@ Public Class FileMenuTests
                  Assert.Equal(2, frmMain.advL_timeSheet.DataRows.Count)
                  Assert.Equal(2, CDate(frmMain.advL_timeSheet.DataRows(0)(0)).Day)
                  IO.File.Delete(backup)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ChoosingRestoreListsTheBackupsOfTheFirstLocationWithoutAnError()
+        OnUi(Sub()
+                 Start(True)
+                 Dim listed As String() = Nothing
+                 ' chosen inside the dialog's own loop, so a message box it shows is met as unexpected
+                 WithDialogs(Sub() FileMenu(2),
+                             Sub(f)
+                                 Dim dv = CType(f, frm_Database).detView
+                                 f.BeginInvoke(New Action(Sub()
+                                                              CType(dv.Items("cbxAction"), ItemComboBox).SelectedIndex = 1
+                                                              listed = CType(dv.Items("cbxFiles"), ItemComboBox).StringData
+                                                              TapToolbar(CType(f, frm_Database).mainToolBar, 0)
+                                                          End Sub))
+                             End Sub)
+                 Dim home As String = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
+                 Assert.Equal(New IO.DirectoryInfo(home).GetFiles("*.sdf").Select(Function(i) i.Name), listed)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RestoreDoesNotOfferTheLiveDatabase()
+        OnUi(Sub()
+                 Start(True)
+                 Database(1, Sub(f)
+                                 Assert.True(IO.File.Exists(AppPath() & "\db_myTimeEasy.sdf"))
+                                 Assert.DoesNotContain("db_myTimeEasy.sdf", CType(f.detView.Items("cbxFiles"), ItemComboBox).StringData)
+                                 TapToolbar(f.mainToolBar, 0)
+                             End Sub)
              End Sub)
     End Sub
 
