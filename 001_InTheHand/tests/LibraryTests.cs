@@ -144,6 +144,19 @@ namespace InTheHand.Tests
         }
 
         [Fact]
+        public void L5_SafeArrayIsReadBackFromItsNativeHeader()
+        {
+            Type type = typeof(ComMarshal).Assembly.GetType("InTheHand.Runtime.InteropServices.SafeArray");
+            IDisposable written = (IDisposable)Activator.CreateInstance(type);
+            type.GetProperty("Data").SetValue(written, new byte[] { 1, 2, 3 });
+            IntPtr header = (IntPtr)type.GetMethod("ToHLocal").Invoke(written, null);
+            object read = Activator.CreateInstance(type, header);
+            Assert.Equal(new byte[] { 1, 2, 3 }, type.GetProperty("Data").GetValue(read));
+            ComMarshal.FreeHGlobal(header);
+            written.Dispose();
+        }
+
+        [Fact]
         public void L6_ComponentIsCreatedCalledAndDisposed()
         {
             ValueObject obj = new ValueObject("CeStub.Value");

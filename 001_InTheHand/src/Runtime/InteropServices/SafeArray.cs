@@ -7,6 +7,7 @@ namespace InTheHand.Runtime.InteropServices
     /// Field order mirrors the native 24-byte layout written by ToHLocal: four shorts, then four
     /// ints. PtrToStructure depends on this order.
     /// </summary>
+    [StructLayout(LayoutKind.Sequential)]
     internal class SafeArray : IDisposable
     {
         short cDims;
@@ -14,7 +15,7 @@ namespace InTheHand.Runtime.InteropServices
         short cbElements;
         short cLocks;
         int handle;
-        IntPtr pvData;
+        int pvData;
         int cElements;
         int lBound;
 
@@ -28,7 +29,7 @@ namespace InTheHand.Runtime.InteropServices
             cbElements = 1;
             cLocks = 0;
             handle = 0;
-            pvData = IntPtr.Zero;
+            pvData = 0;
             cElements = 0;
             lBound = 0;
         }
@@ -63,7 +64,7 @@ namespace InTheHand.Runtime.InteropServices
                 // A null value throws NullReferenceException. The new buffer is owned by this
                 // instance and freed by Dispose.
                 this.cElements = value.Length;
-                this.pvData = ComMarshal.AllocHGlobal(cElements);
+                this.pvData = ComMarshal.AllocHGlobal(cElements).ToInt32();
                 for (int loop = 0; loop < this.cElements; loop++)
                 {
                     Marshal.WriteByte(pvData, loop, value[loop]);
@@ -101,7 +102,7 @@ namespace InTheHand.Runtime.InteropServices
             if (pvData != IntPtr.Zero)
             {
                 ComMarshal.FreeHGlobal(pvData);
-                pvData = IntPtr.Zero;
+                pvData = 0;
             }
             GC.SuppressFinalize(true);
         }
