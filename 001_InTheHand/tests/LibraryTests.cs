@@ -134,6 +134,20 @@ namespace InTheHand.Tests
         }
 
         [Fact]
+        public void L5_DecimalIsLaidOutInsideTheVariant()
+        {
+            IntPtr variant = ComMarshal.AllocHGlobal(16);
+            ComMarshal.GetNativeVariantForObject(-1.25m, variant);
+            byte[] bytes = new byte[16];
+            Marshal.Copy(variant, bytes, 0, 16);
+            Assert.Equal(new byte[] { 14, 0, 2, 0x80, 0, 0, 0, 0, 125, 0, 0, 0, 0, 0, 0, 0 }, bytes);
+            Marshal.WriteInt32(variant, 4, 1);    // Hi32 1 and Lo64 0, as native code stores 2^64
+            Marshal.WriteInt64(variant, 8, 0);
+            Assert.Equal(-184467440737095516.16m, ComMarshal.GetObjectForNativeVariant(variant));
+            ComMarshal.FreeHGlobal(variant);
+        }
+
+        [Fact]
         public void L5_UnsupportedTypeIsRefusedBothWays()
         {
             IntPtr variant = ComMarshal.AllocHGlobal(16);

@@ -80,8 +80,9 @@ namespace InTheHand.Runtime.InteropServices
         }
 
         /// <summary>
-        /// Writes vt at offset 0 and the value at offset 8, the layout of a 32-bit VARIANT. A null
-        /// object or pointer writes nothing and leaves the destination unchanged.
+        /// Writes vt at offset 0 and the value at offset 8 (a DECIMAL fills all 16 bytes), the layout
+        /// of a 32-bit VARIANT. A null object or pointer writes nothing and leaves the destination
+        /// unchanged.
         /// </summary>
         public static void GetNativeVariantForObject(object obj, IntPtr pDstNativeVariant)
         {
@@ -143,12 +144,11 @@ namespace InTheHand.Runtime.InteropServices
                         Marshal.StructureToPtr(obj, new IntPtr(pDstNativeVariant.ToInt32() + 8), false);
                         break;
                     case TypeCode.Decimal:
-                        // convert the decimal value to a LPDECIMAL
-                        IntPtr ptrDecimal = AllocHGlobal(16);
-                        // Copies the four ints from GetBits, 16 bytes, into the block.
-                        Marshal.Copy(decimal.GetBits((decimal)obj), 0, ptrDecimal, 4);
+                        // A DECIMAL fills the whole variant: vt over its reserved word, then scale,
+                        // sign, Hi32 and Lo64, which GetBits holds as flags, hi, then lo and mid.
+                        int[] bits = decimal.GetBits((decimal)obj);
+                        Marshal.Copy(new int[] { bits[3], bits[2], bits[0], bits[1] }, 0, pDstNativeVariant, 4);
                         Marshal.WriteInt16(pDstNativeVariant, 0, (short)VarEnum.VT_DECIMAL);
-                        Marshal.WriteInt32(pDstNativeVariant, 8, ptrDecimal.ToInt32());
                         break;
                     case TypeCode.DateTime:
                         Marshal.WriteInt16(pDstNativeVariant, 0, (short)VarEnum.VT_DATE);
@@ -274,12 +274,11 @@ namespace InTheHand.Runtime.InteropServices
                         oVal = (IntPtr)Marshal.ReadInt32(pSrcNativeVariant, 8);
                         break;
                     case VarEnum.VT_DECIMAL:
-                        IntPtr ptrDec = (IntPtr)Marshal.ReadInt32(pSrcNativeVariant, 8);
                         int[] ints = new int[4];
-                        // Reads the four ints from the pointed-to block, matching the layout
-                        // GetNativeVariantForObject writes.
-                        Marshal.Copy(ptrDec, ints, 0, 4);
-                        oVal = new decimal(ints);
+                        // The DECIMAL fills the variant: scale at byte 2, sign at byte 3, then Hi32
+                        // and Lo64, the layout GetNativeVariantForObject writes.
+                        Marshal.Copy(pSrcNativeVariant, ints, 0, 4);
+                        oVal = new decimal(ints[2], ints[3], ints[1], ints[0] < 0, (byte)(ints[0] >> 16));
                         break;
                     case VarEnum.VT_I1:
                         oVal = Marshal.PtrToStructure(new IntPtr(pSrcNativeVariant.ToInt32() + 8),
