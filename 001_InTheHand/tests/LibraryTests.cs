@@ -85,6 +85,16 @@ namespace InTheHand.Tests
         }
 
         [Fact]
+        public void L4_ABlockThatCannotGrowThrowsAndStays()
+        {
+            IntPtr mem = ComMarshal.AllocHGlobal(8);
+            Marshal.WriteInt32(mem, 0, 0x1234);
+            Assert.Throws<OutOfMemoryException>(() => ComMarshal.ReAllocHGlobal(mem, int.MaxValue));
+            Assert.Equal(0x1234, Marshal.ReadInt32(mem));
+            ComMarshal.FreeHGlobal(mem);
+        }
+
+        [Fact]
         public void L4_NonAsciiBstrRoundTrips()
         {
             IntPtr bstr = ComMarshal.StringToBSTR("Grüße 😀");

@@ -29,6 +29,7 @@
 #define REGDB_E_CLASSNOTREG  ((int32_t)0x80040154)
 #define CO_E_CLASSSTRING     ((int32_t)0x800401F3)
 
+#define LMEM_MOVEABLE 0x02
 #define LMEM_ZEROINIT 0x40
 #define CLSCTX_INPROC_SERVER 1
 #define VT_I4 3
@@ -149,7 +150,7 @@ static int heap_free(void *p)
     return h != 0;
 }
 
-static void *heap_realloc(void *p, uint32_t n, int zero)
+static void *heap_realloc(void *p, uint32_t n, int zero, int move)
 {
     pthread_mutex_lock(&heap_lock);
     struct block *h = header(p);
@@ -161,8 +162,8 @@ static void *heap_realloc(void *p, uint32_t n, int zero)
         h->asked = n;
     }
     pthread_mutex_unlock(&heap_lock);
-    if (!h || in_place)
-        return h ? p : 0;
+    if (!h || in_place || !move)
+        return in_place ? p : 0;
     void *r = heap_alloc(n, zero);
     if (r) {
         memcpy(r, p, asked);
@@ -171,8 +172,8 @@ static void *heap_realloc(void *p, uint32_t n, int zero)
     return r;
 }
 
-/* coredll.dll: LocalAlloc, LocalFree, LocalReAlloc. A fixed block that must grow is moved,
-   which is what ComMarshal.ReAllocHGlobal expects of it. */
+/* coredll.dll: LocalAlloc, LocalFree, LocalReAlloc. A fixed block that cannot grow in place is
+   moved only with LMEM_MOVEABLE; without it LocalReAlloc fails and the block stays. */
 EXPORT void *LocalAlloc(uint32_t flags, int32_t n)
 {
     return n < 0 ? 0 : heap_alloc((uint32_t)n, flags & LMEM_ZEROINIT);
@@ -185,7 +186,7 @@ EXPORT void *LocalFree(void *p)
 
 EXPORT void *LocalReAlloc(void *p, int32_t n, int32_t flags)
 {
-    return n < 0 ? 0 : heap_realloc(p, (uint32_t)n, flags & LMEM_ZEROINIT);
+    return n < 0 ? 0 : heap_realloc(p, (uint32_t)n, flags & LMEM_ZEROINIT, flags & LMEM_MOVEABLE);
 }
 
 /* CoTaskMemAlloc, CoTaskMemFree, CoTaskMemRealloc (imported from oleaut32.dll) */
@@ -208,7 +209,7 @@ EXPORT void *CoTaskMemRealloc(void *p, int32_t n)
         heap_free(p);
         return 0;
     }
-    return heap_realloc(p, (uint32_t)n, 0);
+    return heap_realloc(p, (uint32_t)n, 0, 1);
 }
 
 /* ---- BSTR: a 32-bit byte count, the UTF-16 characters, a 16-bit NUL; the pointer is to the

@@ -341,9 +341,12 @@ namespace InTheHand.Runtime.InteropServices
 
         public static IntPtr ReAllocHGlobal(IntPtr pv, int cb)
         {
-            // This result is not checked: IntPtr.Zero is returned on failure, and the old block
-            // stays valid.
-            return LocalReAlloc(pv, cb, 0x40);
+            // LMEM_MOVEABLE | LMEM_ZEROINIT: a fixed block that cannot grow in place is moved. On
+            // failure the old block stays valid.
+            IntPtr ret = LocalReAlloc(pv, cb, 0x42);
+            if (ret == IntPtr.Zero)
+                throw new OutOfMemoryException("There is insufficient memory to satisfy the request.");
+            return ret;
         }
         public static int Release(IntPtr pUnk)
         {
