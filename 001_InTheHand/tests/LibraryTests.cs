@@ -62,6 +62,13 @@ namespace InTheHand.Tests
         }
 
         [Fact]
+        public void L3_ErrorCodeIsReadThroughTheBaseException()
+        {
+            System.Runtime.InteropServices.ExternalException e = new ComException("Error", unchecked((int)0x80020005));
+            Assert.Equal(unchecked((int)0x80020005), e.ErrorCode);
+        }
+
+        [Fact]
         public void L4_NativeMemoryIsAllocatedResizedAndRead()
         {
             IntPtr mem = ComMarshal.AllocHGlobal(8);

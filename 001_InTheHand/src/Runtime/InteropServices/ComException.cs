@@ -20,7 +20,7 @@ namespace InTheHand.Runtime.InteropServices
         }
 
         public ComException(string message, int errorCode)
-            : base(message)
+            : base(message, errorCode)
         {
             m_errorCode = errorCode;
         }
@@ -30,7 +30,7 @@ namespace InTheHand.Runtime.InteropServices
         {
         }
 
-        public int ErrorCode
+        public override int ErrorCode
         {
             get { return m_errorCode; }
         }
