@@ -166,7 +166,7 @@ namespace InTheHand
                     prop = Marshal.ReadInt32(values[0], 16);
                     break;
                 case VarEnum.VT_BOOL:
-                    int i = Marshal.ReadInt32(values[0], 16);
+                    short i = Marshal.ReadInt16(values[0], 16);
                     prop = (i != 0 ? true : false);
                     break;
                 case VarEnum.VT_VARIANT:
@@ -245,7 +245,7 @@ namespace InTheHand
                     Marshal.WriteInt32(values[0], 8, (int)newvalue);
                     break;
                 case VarEnum.VT_BOOL:
-                    Marshal.WriteInt32(values[0], 8, ((bool)newvalue) ? 1 : 0);
+                    Marshal.WriteInt32(values[0], 8, ((bool)newvalue) ? -1 : 0);
                     break;
                 case VarEnum.VT_DISPATCH:
                 case VarEnum.VT_UNKNOWN:

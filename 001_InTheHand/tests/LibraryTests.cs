@@ -165,6 +165,19 @@ namespace InTheHand.Tests
         }
 
         [Fact]
+        public void L5_BooleanIsASixteenBitVariantBool()
+        {
+            IntPtr variant = ComMarshal.AllocHGlobal(16);
+            ComMarshal.GetNativeVariantForObject(true, variant);
+            Assert.Equal((short)-1, Marshal.ReadInt16(variant, 8));
+            ComMarshal.GetNativeVariantForObject(0x10000, variant);
+            Marshal.WriteInt16(variant, 0, (short)VarEnum.VT_BOOL);    // native code stores false over it
+            Marshal.WriteInt16(variant, 8, 0);
+            Assert.Equal(false, ComMarshal.GetObjectForNativeVariant(variant));
+            ComMarshal.FreeHGlobal(variant);
+        }
+
+        [Fact]
         public void L5_UnsupportedTypeIsRefusedBothWays()
         {
             IntPtr variant = ComMarshal.AllocHGlobal(16);

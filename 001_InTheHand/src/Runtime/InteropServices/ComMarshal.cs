@@ -166,7 +166,7 @@ namespace InTheHand.Runtime.InteropServices
                         break;
                     case TypeCode.Boolean:
                         Marshal.WriteInt16(pDstNativeVariant, 0, (short)VarEnum.VT_BOOL);
-                        Marshal.WriteInt32(pDstNativeVariant, 8, ((bool)obj) ? 1 : 0);
+                        Marshal.WriteInt32(pDstNativeVariant, 8, ((bool)obj) ? -1 : 0);
                         break;
                     case TypeCode.SByte:
                         Marshal.WriteInt16(pDstNativeVariant, 0, (short)VarEnum.VT_I1);
@@ -259,7 +259,7 @@ namespace InTheHand.Runtime.InteropServices
                         oVal = new ComException("Error", errorCode);
                         break;
                     case VarEnum.VT_BOOL:
-                        int val = Marshal.ReadInt32(pSrcNativeVariant, 8);
+                        short val = Marshal.ReadInt16(pSrcNativeVariant, 8);
                         // Any nonzero value counts as true, so VARIANT_TRUE (-1) and 1 both give
                         // true.
                         oVal = (val == 0) ? false : true;
