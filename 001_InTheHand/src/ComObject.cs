@@ -60,10 +60,10 @@ namespace InTheHand
         {
             IntPtr ptr = IntPtr.Zero;
             Guid IID_IUnknown = new Guid("00000000-0000-0000-C000-000000000046");
-            // A failed creation leaves ptr zero, so IsDisposed is true and any Invoke throws
-            // ObjectDisposedException.
-            CoCreateInstance(ref Clsid, IntPtr.Zero, CLSCTX_INPROC_SERVER,
+            // A failed creation throws the exception its result maps to, as an unknown ProgID does.
+            int hr = CoCreateInstance(ref Clsid, IntPtr.Zero, CLSCTX_INPROC_SERVER,
                 ref IID_IUnknown, ref ptr);
+            ComMarshal.ThrowExceptionForHR(hr);
             return ptr;
         }
 
@@ -324,12 +324,12 @@ namespace InTheHand
             ar[1] = ComMarshal.AllocHGlobal(16);
             Marshal.WriteInt32(ar[1], 8, interfacePtr.ToInt32());
             int hr = Invoke(0, vars, ar);
-            ComMarshal.ThrowExceptionForHR(hr);
             ptr = (IntPtr)Marshal.ReadInt32(interfacePtr);
             ComMarshal.FreeHGlobal(guidPtr);
             ComMarshal.FreeHGlobal(interfacePtr);
             ComMarshal.FreeHGlobal(ar[0]);
             ComMarshal.FreeHGlobal(ar[1]);
+            ComMarshal.ThrowExceptionForHR(hr);
             return ptr;
 
         }

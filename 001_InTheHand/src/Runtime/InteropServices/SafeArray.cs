@@ -62,9 +62,12 @@ namespace InTheHand.Runtime.InteropServices
             set
             {
                 // A null value throws NullReferenceException. The new buffer is owned by this
-                // instance and freed by Dispose.
+                // instance and freed by Dispose, or here when Data is set again.
                 this.cElements = value.Length;
+                int old = pvData;
                 this.pvData = ComMarshal.AllocHGlobal(cElements).ToInt32();
+                if (old != 0)
+                    ComMarshal.FreeHGlobal(old);
                 for (int loop = 0; loop < this.cElements; loop++)
                 {
                     Marshal.WriteByte(pvData, loop, value[loop]);
