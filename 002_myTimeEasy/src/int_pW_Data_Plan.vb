@@ -119,8 +119,10 @@ Public Class int_pW_Data_Plan
                 Catch exc As Exception
                     wkExceptionModule = Me.GetType.FullName.ToString
                     wkExceptionAction = "insert tblDayPlan"
-                    wkSQLException = CType(exc, SqlCeException)
-                    frmError.ShowDialog()
+                    ' A failure that is no database error, such as a time value that does not
+                    ' convert, has no database details for the error display, so its message shows.
+                    wkSQLException = TryCast(exc, SqlCeException)
+                    If wkSQLException Is Nothing Then MessageBox.Show(exc.Message, wkExceptionAction) Else frmError.ShowDialog()
                 End Try
 
                 tmpDateItem = CType(frmMain.dtlvPlanEdit.Items("fldPlanzeit").Text, DateTime)
@@ -247,8 +249,9 @@ Public Class int_pW_Data_Plan
         Catch exc As Exception
             wkExceptionModule = Me.GetType.FullName.ToString
             wkExceptionAction = "insert tblDayPlan"
-            wkSQLException = CType(exc, SqlCeException)
-            frmError.ShowDialog()
+            ' As in insertPlanDaten, a failure that is no database error shows its message.
+            wkSQLException = TryCast(exc, SqlCeException)
+            If wkSQLException Is Nothing Then MessageBox.Show(exc.Message, wkExceptionAction) Else frmError.ShowDialog()
         End Try
 
         Try

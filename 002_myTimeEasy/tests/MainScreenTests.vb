@@ -237,6 +237,23 @@ Public Class MainScreenTests
     End Sub
 
     <Fact>
+    Public Sub PlanMonth_AnEntryWithoutItsTimeIsReported_AndTheMonthIsStillCreated()
+        OnUi(Sub()
+                 StartFresh()
+                 Dim nextMonth = ThisMonth().AddMonths(1)
+                 Dim monday = Enumerable.Range(0, 7).Select(Function(d) nextMonth.AddDays(d)).First(Function(d) d.DayOfWeek = DayOfWeek.Monday)
+                 Exec("insert into tblTimeSheet (fldFrom, fldTo, fldCustomer) values (@p0, @p1, 'My Company')", Format(monday.AddHours(8), "s"), Format(monday.AddHours(9), "s"))
+                 Tap(frmMain.cmdPlanIst)
+                 Dim seen As New List(Of String)
+                 WithDialogs(Sub() CreatePlan(nextMonth, "08:00", False, False), Press(DialogResult.OK, seen))
+                 Assert.Contains("insert tblDayPlan", seen.Single())
+                 Assert.False(frmMain.pnlPlanMonat.Visible)
+                 Dim weekdays = Enumerable.Range(0, Date.DaysInMonth(nextMonth.Year, nextMonth.Month)).Count(Function(d) nextMonth.AddDays(d).DayOfWeek <> DayOfWeek.Saturday AndAlso nextMonth.AddDays(d).DayOfWeek <> DayOfWeek.Sunday)
+                 Assert.Equal(weekdays, CInt(StartTests.Scalar("select count(*) from tblDayPlan")))
+             End Sub)
+    End Sub
+
+    <Fact>
     Public Sub PlanShowsCountedActualMinusPlanPerDay_AndTheTotals_AMonthOnlyOnce()
         OnUi(Sub()
                  StartFresh()
