@@ -117,7 +117,7 @@ Public Class int_pW_Data_Zeit
                     MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                 Return False
             Else
-                Dim wkDatumVon, wkDatumNach As Date
+                Dim wkDatumVon As Date = wkNach, wkDatumNach As Date
                 Try
                     sSQL = "Select * from tblTimesheet where Convert(nvarchar(10), fldFrom, 20) = '" & _
                             Format(wkVon, "s").Substring(0, 10) & "'"
@@ -148,10 +148,14 @@ Public Class int_pW_Data_Zeit
                         sSQL &= sqlText(dtr("fldContract")) & "', '"
                         sSQL &= sqlText(dtr("fldText")) & "', '"
                         sSQL &= sqlText(dtr("fldCustomer")) & "', "
-                        sSQL &= dtr("fldStdSatz").ToString & ", "
-                        sSQL &= dtr("fldNetto").ToString & ", '" & _
+                        sSQL &= "@StdSatz, "
+                        sSQL &= "@Netto, '" & _
                             sqlText(dtr("fldBreak")) & "')"
                         cmdSQL = New SqlCeCommand(sSQL, DBaseHandling.conDatabase)
+                        ' Rate and amount go over as they are stored, so a decimal comma or an
+                        ' empty rate cannot break the VALUES list.
+                        cmdSQL.Parameters.Add(New SqlCeParameter("@StdSatz", dtr("fldStdSatz")))
+                        cmdSQL.Parameters.Add(New SqlCeParameter("@Netto", dtr("fldNetto")))
                         cmdSQL.ExecuteNonQuery()
                     Loop
                     dtr.Close()
@@ -162,9 +166,9 @@ Public Class int_pW_Data_Zeit
                     frmError.ShowDialog()
                     Return False
                 End Try
-                ' wkDatumVon is only set inside the loop and holds the From time of the last
+                ' wkDatumVon starts as wkNach and inside the loop holds the From time of the last
                 ' copied entry. insertTag stores it as is, so the new tblDay row carries that time
-                ' of day.
+                ' of day, or wkNach's when the day has no entries.
                 Call insertTag(wkDatumVon)
                 Return True
             End If
@@ -228,14 +232,15 @@ Public Class int_pW_Data_Zeit
         Try
             sSQL = "INSERT INTO tblDay ("
             sSQL &= "fldFrom, fldTo, fldNetto, fldTimeDiff"
-            sSQL &= ") VALUES ('"
-            sSQL &= Format(wkDate, "s") & "', '"
-            sSQL &= Format(wkDate, "s") & "', "
-            sSQL &= wkNettoGes & ", '"
+            sSQL &= ") VALUES (@Von, @Bis, @Netto, @Diff)"
+            cmdSQL = New SqlCeCommand(sSQL, DBaseHandling.conDatabase)
+            cmdSQL.Parameters.Add(New SqlCeParameter("@Von", Format(wkDate, "s")))
+            cmdSQL.Parameters.Add(New SqlCeParameter("@Bis", Format(wkDate, "s")))
+            ' The sum is empty for a day without entries, which stores 0.
+            cmdSQL.Parameters.Add(New SqlCeParameter("@Netto", CDec(IIf(wkNettoGes = "", "0", wkNettoGes))))
             ' Drops the seconds from TimeSpan.ToString, so 07:45:00 becomes 07:45. A total of a
             ' day or more, 1.02:30:00, becomes 1.02:30.
-            sSQL &= wkTotal.ToString.Substring(0, wkTotal.ToString.Length - 3) & "')"
-            cmdSQL = New SqlCeCommand(sSQL, DBaseHandling.conDatabase)
+            cmdSQL.Parameters.Add(New SqlCeParameter("@Diff", wkTotal.ToString.Substring(0, wkTotal.ToString.Length - 3)))
             cmdSQL.ExecuteNonQuery()
 
             Call int_pW_Plan.updatePlanDatenDiff(wkDate, wkTotal)

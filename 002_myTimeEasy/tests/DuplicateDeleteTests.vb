@@ -153,6 +153,43 @@ Public Class DuplicateDeleteTests
     End Sub
 
     <Fact>
+    Public Sub DuplicateDay_UnderADecimalComma_KeepsAmountsAndMissingRates_AlsoADayWithoutEntries()
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        OnUi(Sub()
+                 Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+                 Try
+                     StartFresh()
+                     Scalar("update tblTimeSheet set fldNetto = 212.5 where fldNetto = 200")
+                     Scalar("update tblTimeSheet set fldStdSatz = null where fldNetto = 250")
+                     WithDialogs(Sub() frmMain.advL_timeSheet.ClickCell(1, "LadvImgDuplicate"),
+                                 Sub(f) TapToolbar(CType(f, frm_TimesheetNew).toolBar_Control, 1))
+                     Dim onDay3 As String = " from tblTimeSheet" & DayWhere
+                     Assert.Equal(462.5D, CDec(Scalar("select sum(fldNetto)" & onDay3, DayText(3))))
+                     Assert.Equal(1, CInt(Scalar("select count(*)" & onDay3 & " and fldStdSatz is null", DayText(3))))
+                     Assert.Equal(462.5D, CDec(Scalar("select fldNetto from tblDay" & DayWhere, DayText(3))))
+
+                     ' a day row without entries is copied as an empty day on the target day
+                     Dim cmd As New SqlCeCommand("insert into tblDay (fldFrom, fldTo, fldNetto, fldTimeDiff) values (@from, @from, 0, '00:00')", DBaseHandling.conDatabase)
+                     cmd.Parameters.AddWithValue("@from", Format(Day(10).AddHours(8), "s"))
+                     cmd.ExecuteNonQuery()
+                     frmMain.advL_timeSheet.ClickCell(0, "DateTime")
+                     WithDialogs(Sub() frmMain.advL_timeSheet.ClickCell(0, "LadvImgDuplicate"),
+                                 Sub(f)
+                                     Dim d = CType(f, frm_TimesheetNew)
+                                     d.dtlV_Duplicate.Items("DateTimeFrom").Value = Day(10)
+                                     d.dtlV_Duplicate.Items("DateTimeTo").Value = Day(11).AddHours(8)
+                                     TapToolbar(d.toolBar_Control, 1)
+                                 End Sub)
+                     Assert.Equal(Day(11).AddHours(8), CDate(Scalar("select fldFrom from tblDay" & DayWhere, DayText(11))))
+                     Assert.Equal(0D, CDec(Scalar("select fldNetto from tblDay" & DayWhere, DayText(11))))
+                     Assert.Equal(Day(1), CDate(Scalar("select min(fldFrom) from tblDay")).Date)
+                 Finally
+                     Threading.Thread.CurrentThread.CurrentCulture = culture
+                 End Try
+             End Sub)
+    End Sub
+
+    <Fact>
     Public Sub DuplicateDay_RefusesASourceWithoutDayAndATakenTarget()
         OnUi(Sub()
                  StartFresh()
