@@ -368,8 +368,8 @@ Public Class int_pW_Data_Zeit
 
         Dim wkTimeDiff As TimeSpan
         Dim wkBetrag As Decimal
-        Dim wkNetto As String
-        Dim wkBrutto As String
+        Dim wkNetto As String = "0"
+        Dim wkBrutto As String = "0"
         Dim wkMwSt As String
         Dim wkInvNetto As String
         Dim wkZeitDiff As String
@@ -428,6 +428,7 @@ Public Class int_pW_Data_Zeit
                     Else
                         daten(3) = (frm_Main.GetLocalMoney(wkTimeDiff.TotalHours.ToString, False))
                         daten(4) = frmMain.MakeDBMoney("0")
+                        wkMwSt = "0"
                         daten(3) = frmMain.MakeDBMoney(daten(3))
                     End If
 
@@ -442,7 +443,9 @@ Public Class int_pW_Data_Zeit
                         daten(3) = frmMain.MakeDBMoney(wkBetrag)
                         wkBrutto = 0
                         wkNetto = 0
-                        wkMwSt = 0
+                        ' The group's stored amount (wkInvNetto) plus this entry's rate times
+                        ' hours. A stored 600.00 plus 2:15 at 80 gives 780.
+                        wkMwSt = frmMain.MakeDBMoney(CDec(frm_Main.GetLocalMoney(wkInvNetto, False)) + CDec(wkMwSt))
                         Call updateInvoiceData(wkDate, daten, wkBrutto, wkNetto, wkMwSt)
                     Else
                         wkBrutto = frmMain.MakeDBMoney(wkBrutto)

@@ -184,6 +184,24 @@ Public Class FileMenuTests
     End Function
 
     <Fact>
+    Public Sub MonthsInvoiceDataSumsEachGroupsHoursAndAmount()
+        OnUi(Sub()
+                 Start(True)
+                 Dim month As New Date(Date.Today.Year, Date.Today.Month, 1)
+                 ' Demo Corp. 4:00 at 50; My Company 5:00 at no rate, then 12:00 at 50
+                 Execute("update tblTimeSheet set fldStdSatz = 0 where fldFrom = @p0", Format(month.AddHours(12), "s"))
+                 Call New int_pW_Data_Zeit().generateInvoiceData(month)
+                 Dim rows As New List(Of String)
+                 Dim r = Reader("select fldCustomer, fldTimeDiff, fldBetrag from tblInvoice order by fldCustomer")
+                 While r.Read()
+                     rows.Add(r(0) & "|" & r(1) & "|" & r(2))
+                 End While
+                 r.Close()
+                 Assert.Equal({"Demo Corp.|4|200.00", "My Company|17|600.00"}, rows)
+             End Sub)
+    End Sub
+
+    <Fact>
     Public Sub DatabaseIsBackedUpToAFileAndCompacted()
         OnUi(Sub()
                  Start(True)
