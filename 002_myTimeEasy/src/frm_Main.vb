@@ -266,7 +266,7 @@ Public Class frm_Main
                         e.DataRow.Selected = True
                         newDateTimeFrom = Me.advL_timeSheet.DataRows(e.RowIndex).Item(1)
                         Me.newPosition()
-                        Me.openPosition(Me.advL_timeSheet.DataRows.IndexOf(Me.advL_timeSheet.SelectedRow), Me.advL_timeSheet.SelectedRow.Item(0))
+                        If Me.advL_timeSheet.SelectedRow IsNot Nothing Then Me.openPosition(Me.advL_timeSheet.DataRows.IndexOf(Me.advL_timeSheet.SelectedRow), Me.advL_timeSheet.SelectedRow.Item(0))
                 End Select
             Case 2
                 Select Case e.Cell.Name
@@ -292,7 +292,7 @@ Public Class frm_Main
                         swtAction = 3
                         newDateTimeFrom = Me.advL_timeSheet.DataRows(e.RowIndex).Item(1)
                         Me.newPosition()
-                        Me.openPosition(Me.advL_timeSheet.DataRows.IndexOf(Me.advL_timeSheet.SelectedRow), Me.advL_timeSheet.SelectedRow.Item(0))
+                        If Me.advL_timeSheet.SelectedRow IsNot Nothing Then Me.openPosition(Me.advL_timeSheet.DataRows.IndexOf(Me.advL_timeSheet.SelectedRow), Me.advL_timeSheet.SelectedRow.Item(0))
 
                     Case "LadvImgDuplicate"
                         ' When unregistered and registryCheck returns True, only the message is

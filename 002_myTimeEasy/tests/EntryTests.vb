@@ -148,6 +148,28 @@ Public Class EntryTests
     End Sub
 
     <Fact>
+    Public Sub InsertOnADay_ReloadsTheListEvenWhenTheOldSelectionIsGone()
+        OnUi(Sub()
+                 StartFresh()
+                 Dim list = frmMain.advL_timeSheet
+                 ' the 2nd opened above the 1st: the 1st is row 2, but the reloaded month has 2 rows
+                 list.ClickCell(0, "DateTime")
+                 Dialog(Sub() list.ClickCell(2, "LadvImgInsert"), Sub(d) TapToolbar(d.toolBar_Control, 1))
+                 Assert.Equal("11:00 450.00", DayRow(1))
+                 Assert.Equal(2, list.DataRows.Count)
+                 ' the opened 1st (row 1) gets an entry in the next month, whose list has one row
+                 Dim nextMonth = New Date(Date.Today.Year, Date.Today.Month, 1).AddMonths(1)
+                 list.ClickCell(1, "DateTime")
+                 Dialog(Sub() list.ClickCell(1, "LadvImgInsert"), Sub(d)
+                                                                       Fill(d, nextMonth.AddHours(8), nextMonth.AddHours(9), "00:00")
+                                                                       TapToolbar(d.toolBar_Control, 1)
+                                                                   End Sub)
+                 Assert.Equal(1, list.DataRows.Count)
+                 Assert.Equal(nextMonth.AddHours(8), CDate(list.DataRows(0)(0)))
+             End Sub)
+    End Sub
+
+    <Fact>
     Public Sub NewEntryChecks_ShowTheirMessageAndSaveNothing()
         OnUi(Sub()
                  StartFresh()
