@@ -243,6 +243,9 @@ Public Class frm_CategorysNew
                         rowHeader.Item(0) = DR("fldKey")
                         rowHeader.Item(2) = DR("fldPrjWork")
                         rowHeader.Item(6) = -1
+                        ' Column 7 is the rate (none stored reads as 0) and column 8 whether it is invoiced.
+                        If Not IsDBNull(DR("fldStdSatz")) Then rowHeader.Item(7) = DR("fldStdSatz")
+                        rowHeader.Item(8) = DR("fldRechnung")
 
                         If DR("fldStandard") = True Then
                             rowHeader.Item(5) = 6
@@ -320,6 +323,7 @@ Public Class frm_CategorysNew
 
                                     If e.DataRow(8) = True Then
                                         choosenBetrag = e.DataRow(7)
+                                        choosenInvoicable = True
 
                                         'SCXZ - provisorisch
                                         If CDec(choosenBetrag) = 0 Then
@@ -715,6 +719,8 @@ Public Class frm_CategorysNew
             End Select
         End If
 
+        ' readProject disables the button for the default entry; every other entry may be marked.
+        cmdStandard.Enabled = True
         Select Case intCategoryIdx
             Case 0
                 pnlCustomer.Location = pnlLocationEdit

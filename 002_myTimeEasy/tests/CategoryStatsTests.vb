@@ -172,9 +172,13 @@ Public Class CategoryStatsTests
                                    End Sub)
                  Assert.Equal(1, CInt(StartTests.Scalar("select count(*) from tblKunden where fldStandard = 1")))
                  Assert.Equal("Sample Ltd.", StartTests.Scalar("select fldCompanyName from tblKunden where fldStandard = 1"))
-                 ' in the editor: a new work type marked default
+                 ' in the editor: a new work type marked default, also after the default was opened
                  OpenCategories(1, Sub(c)
+                                       TapCell(c, RowOf(c, "Office work"), 3)
+                                       Assert.False(c.cmdStandard.Enabled)
+                                       TapToolbar(c.toolBar_Control, 0)
                                        Tap(c.cmdChoiceNew)
+                                       Assert.True(c.cmdStandard.Enabled)
                                        c.mwTxtChoiceNewValue.Text = "Support"
                                        Tap(c.cmdStandard)
                                        c.Close()
@@ -184,7 +188,9 @@ Public Class CategoryStatsTests
                  Assert.Equal(1, CInt(StartTests.Scalar("select count(*) from tblProjectWork where fldStandard = 1")))
                  Assert.Equal("Support", StartTests.Scalar("select fldPrjWork from tblProjectWork where fldStandard = 1"))
 
-                 ' a new entry starts with the defaults; its choice buttons open the same list for picking
+                 ' a new entry starts with the defaults; its choice buttons open the same list for
+                 ' picking, a work type with its rate, invoiced
+                 Call New SqlCeCommand("update tblProjectWork set fldStdSatz = 40 where fldPrjWork = 'Travel'", DBaseHandling.conDatabase).ExecuteNonQuery()
                  Dim frmTimeNew As frm_TimesheetNew = Nothing
                  WithDialogs(Sub() Tap(frmMain.cmdNew_Header),
                              Sub(f)
@@ -195,6 +201,8 @@ Public Class CategoryStatsTests
                                  Assert.Equal("Demo Corp.", frmTimeNew.dtlV_newTime.Items("Customer").Text)
                                  Inner(Sub() Tap(frmTimeNew.cmdChoice_work), Pick("Work types", "Travel"))
                                  Assert.Equal("Travel", frmTimeNew.dtlV_newTime.Items("Work").Text)
+                                 Assert.Equal(40D, CDec(choosenBetrag))
+                                 Assert.True(choosenInvoicable)
                                  TapToolbar(frmTimeNew.toolBar_Control, 0)
                              End Sub)
                  Assert.False(frmTimeNew.Visible)
