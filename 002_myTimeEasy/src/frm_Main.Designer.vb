@@ -558,13 +558,13 @@ Partial Class frm_Main
         Me.imgList24.ImageSize = New System.Drawing.Size(24, 24)
         Me.advl_Plan.BackColor = System.Drawing.Color.LemonChiffon
         Me.advl_Plan.Border = False
-        Me.advl_Plan.DbConnector.SelectedTemplateIndex = 2
+        Me.advl_Plan.DbConnector.SelectedTemplateIndex = 1
         Me.advl_Plan.DbConnector.TemplateIndex = 1
         Me.advl_Plan.FooterRow = New Resco.Controls.HeaderRow(2, New String() {""})
         Me.advl_Plan.GridColor = System.Drawing.Color.DarkSlateGray
         Me.advl_Plan.HeaderRow = New Resco.Controls.HeaderRow(0, New String() {""})
         Me.advl_Plan.Location = New System.Drawing.Point(256, 8)
-        Me.advl_Plan.SelectedTemplateIndex = 2
+        Me.advl_Plan.SelectedTemplateIndex = 1
         Me.advl_Plan.SelectionMode = Resco.Controls.SelectionMode.FullRow
         Me.advl_Plan.ShowFooter = True
         Me.advl_Plan.ShowHeader = True
