@@ -525,7 +525,7 @@ Public Class frm_TimesheetNew
     End Sub
     ''' <summary>
     ''' Rewrites the entry with fldAutoID = wkAutoID. It returns False without writing when the day
-    ''' changed or when the break exceeds the span.
+    ''' changed or when the break exceeds the span, and False when the update fails.
     ''' </summary>
     Public Function updatePosition(ByVal wkAutoID As Integer) As Boolean
         ' Update current position except date from
@@ -602,6 +602,8 @@ Public Class frm_TimesheetNew
                 Dim frmError As New frm_errorDisplay
                 frmError.ShowDialog()
                 frmError.Dispose()
+                updatePosition = False
+                Exit Function
             End Try
             updatePosition = True
         End If
