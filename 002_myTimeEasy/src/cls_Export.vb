@@ -83,7 +83,7 @@ Public Class cls_Export
                             Do While SdrMainHeaders.Read
                                 strExportfile.Append("   <customer>")
                                 strExportfile.Append(vbCrLf)
-                                strExportfile.Append("       <CustomerName>" & SdrMainHeaders.GetSqlString(0).ToString & "</CustomerName>")
+                                strExportfile.Append("       <CustomerName>" & Security.SecurityElement.Escape(SdrMainHeaders.GetSqlString(0).ToString) & "</CustomerName>")
                                 strExportfile.Append(vbCrLf)
                                 CmdHeaders.CommandText = "SELECT * FROM tblWorkHeader WHERE CONVERT(nvarchar(7), fldFrom, 20) = '" & _
                                     Year.ToString & "-" & Month.ToString.PadLeft(2, "0"c) & "' AND fldCustomer = @Customer ORDER BY fldFrom ASC"
@@ -134,13 +134,13 @@ Public Class cls_Export
                                         ' the value reads locally.
                                         strExportfile.Append("               <HourlyWage>" & SdrSheet.GetSqlDecimal(8).ToString.Replace(".", strDecCurrency) & "</HourlyWage>")
                                         strExportfile.Append(vbCrLf)
-                                        strExportfile.Append("               <Project>" & SdrSheet.GetSqlString(3).ToString & "</Project>")
+                                        strExportfile.Append("               <Project>" & Security.SecurityElement.Escape(SdrSheet.GetSqlString(3).ToString) & "</Project>")
                                         strExportfile.Append(vbCrLf)
-                                        strExportfile.Append("               <Work>" & SdrSheet.GetSqlString(4).ToString & "</Work>")
+                                        strExportfile.Append("               <Work>" & Security.SecurityElement.Escape(SdrSheet.GetSqlString(4).ToString) & "</Work>")
                                         strExportfile.Append(vbCrLf)
-                                        strExportfile.Append("               <Contract>" & SdrSheet.GetSqlString(5).ToString & "</Contract>")
+                                        strExportfile.Append("               <Contract>" & Security.SecurityElement.Escape(SdrSheet.GetSqlString(5).ToString) & "</Contract>")
                                         strExportfile.Append(vbCrLf)
-                                        strExportfile.Append("               <Description>" & SdrSheet.GetSqlString(6).ToString & "</Description>")
+                                        strExportfile.Append("               <Description>" & Security.SecurityElement.Escape(SdrSheet.GetSqlString(6).ToString) & "</Description>")
                                         strExportfile.Append(vbCrLf)
                                         strExportfile.Append("           </position>")
                                         strExportfile.Append(vbCrLf)
@@ -176,7 +176,7 @@ Public Class cls_Export
                                     ' Day summary row with 11 fields, matching the header. Only
                                     ' Customer, Date and the five-character day total in Time are
                                     ' filled; the other fields are empty quoted strings.
-                                    strExportfile.Append(""""c & SdrMainHeaders.GetSqlString(0).ToString & """;""" & _
+                                    strExportfile.Append(""""c & SdrMainHeaders.GetSqlString(0).ToString.Replace("""", """""") & """;""" & _
                                                          SdrHeaders.GetSqlDateTime(1).Value.ToShortDateString & """;""""" & _
                                                          ";""""" & _
                                                          ";""""" & _
@@ -198,17 +198,17 @@ Public Class cls_Export
                                         ' The customer field here comes from sheet column 7, while
                                         ' the date comes from the header row rather than the
                                         ' entry's own From.
-                                        strExportfile.Append(""""c & SdrSheet.GetSqlString(7).ToString & """;""" & _
+                                        strExportfile.Append(""""c & SdrSheet.GetSqlString(7).ToString.Replace("""", """""") & """;""" & _
                                                              SdrHeaders.GetSqlDateTime(1).Value.ToShortDateString & """;""" & _
                                                              SdrSheet.GetSqlDateTime(0).Value.ToShortTimeString & """;""" & _
                                                              SdrSheet.GetSqlDateTime(1).Value.ToShortTimeString & """;""" & _
                                                              SdrSheet.GetSqlString(11).ToString & """;""" & _
                                                              SdrSheet.GetSqlString(2).ToString & """;""" & _
                                                              SdrSheet.GetSqlDecimal(8).ToString.Replace(".", strDecCurrency) & """;""" & _
-                                                             SdrSheet.GetSqlString(3).ToString & """;""" & _
-                                                             SdrSheet.GetSqlString(4).ToString & """;""" & _
-                                                             SdrSheet.GetSqlString(5).ToString & """;""" & _
-                                                             SdrSheet.GetSqlString(6).ToString & """")
+                                                             SdrSheet.GetSqlString(3).ToString.Replace("""", """""") & """;""" & _
+                                                             SdrSheet.GetSqlString(4).ToString.Replace("""", """""") & """;""" & _
+                                                             SdrSheet.GetSqlString(5).ToString.Replace("""", """""") & """;""" & _
+                                                             SdrSheet.GetSqlString(6).ToString.Replace("""", """""") & """")
                                         strExportfile.Append(vbCrLf)
                                     Loop
                                     SdrSheet.Close()
@@ -218,7 +218,7 @@ Public Class cls_Export
                             SdrMainHeaders.Close()
                         End If
                 End Select
-                SdrHeaders.Close()
+                If SdrHeaders IsNot Nothing Then SdrHeaders.Close()
                 ' StreamWriter(path) writes UTF-8 as declared in the XML prolog and replaces any
                 ' existing file of that name.
                 Dim swExportFile = New StreamWriter(dlgSave.FileName)
