@@ -292,6 +292,7 @@ Public Class frm_Database
 
                 Return True
             Catch ex As Exception
+                If DBaseHandling.conDatabase.State = ConnectionState.Closed Then DBaseHandling.conDatabase.Open()
                 MessageBox.Show(int_pW_LanguageText.getMessage("msgErr_MakeBackup"), int_pW_LanguageText.getMessage("msgCapt_Error"), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                 Return False
             End Try
@@ -325,6 +326,7 @@ Public Class frm_Database
 
                 Return True
             Catch ex As Exception
+                If DBaseHandling.conDatabase.State = ConnectionState.Closed Then DBaseHandling.conDatabase.Open()
                 MessageBox.Show(int_pW_LanguageText.getMessage("msgErr_RestoreBackup"), int_pW_LanguageText.getMessage("msgCapt_Error"), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                 Return False
             End Try

@@ -87,7 +87,9 @@ Public Class FileMenuTests
         OnUi(Sub()
                  Start(True)
                  Dim month As New Date(Date.Today.Year, Date.Today.Month, 1)
+                 Execute("update tblTimeSheet set fldText = @p0", "R&D <review>")
                  Dim xml = XDocument.Parse(ExportMonth(IO.Path.Combine(IO.Path.GetTempPath(), "myTimeEasy-j12"), "XML"))
+                 Assert.All(xml.Descendants("Description"), Sub(d) Assert.Equal("R&D <review>", d.Value))
 
                  ' the month's entries by customer and time, and each customer's day totals
                  Dim entries As New List(Of String)
@@ -116,6 +118,10 @@ Public Class FileMenuTests
                  Next
                  Assert.Equal(entries, shownEntries)
                  Assert.Equal(days.Select(Function(d) d & "|" & sums(d).ToString("hh\:mm")), shownDays)
+
+                 ' days without entries leave the report empty, and it is still written
+                 Execute("delete from tblTimeSheet")
+                 Assert.Empty(XDocument.Parse(ExportMonth(IO.Path.Combine(IO.Path.GetTempPath(), "myTimeEasy-j12"), "XML")).Root.Elements())
              End Sub)
     End Sub
 
@@ -132,7 +138,7 @@ Public Class FileMenuTests
                  r.Close()
                  ' a second entry that day, and one in the month before
                  Dim insert = "insert into tblTimeSheet (fldFrom, fldTo, fldTimeDiff, fldStdSatz, fldNetto, fldProject, fldWork, fldContract, fldText, fldCustomer, fldBreak) values (@p0, @p1, @p2, '40', '60', '', @p3, '', @p4, @p5, '00:15')"
-                 Execute(insert, Format(day2.AddHours(19), "s"), Format(day2.AddHours(21), "s"), "01:45", work, "evening", customer)
+                 Execute(insert, Format(day2.AddHours(19), "s"), Format(day2.AddHours(21), "s"), "01:45", work, "evening ""late""", customer)
                  Execute(insert, Format(month.AddDays(-3).AddHours(8), "s"), Format(month.AddDays(-3).AddHours(9), "s"), "01:00", work, "last month", customer)
 
                  Dim lines = ExportMonth(IO.Path.Combine(IO.Path.GetTempPath(), "myTimeEasy-j12csv"), "CSV").Split(New String() {vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
@@ -143,7 +149,7 @@ Public Class FileMenuTests
                  Dim at As Integer = Array.IndexOf(lines, d2 & """"";"""";"""";""13:45"";"""";"""";"""";"""";""""")
                  Assert.True(at > 0, String.Join(vbLf, lines))
                  Assert.Equal(d2 & """" & day2.AddHours(7).ToShortTimeString & """;""" & day2.AddHours(19).ToShortTimeString & """;""00:00"";""12:00"";""50" & intDecimal & "00"";"""";""" & work & """;"""";""""", lines(at + 1))
-                 Assert.Equal(d2 & """" & day2.AddHours(19).ToShortTimeString & """;""" & day2.AddHours(21).ToShortTimeString & """;""00:15"";""01:45"";""40" & intDecimal & "00"";"""";""" & work & """;"""";""evening""", lines(at + 2))
+                 Assert.Equal(d2 & """" & day2.AddHours(19).ToShortTimeString & """;""" & day2.AddHours(21).ToShortTimeString & """;""00:15"";""01:45"";""40" & intDecimal & "00"";"""";""" & work & """;"""";""evening """"late""""""", lines(at + 2))
                  Assert.DoesNotContain(lines, Function(l) l.Contains("last month") OrElse l.Contains(month.AddDays(-3).ToShortDateString))
              End Sub)
     End Sub
@@ -198,6 +204,10 @@ Public Class FileMenuTests
                                  name.Text = ""
                                  Assert.Contains(name.Label, PressOk(f))
                                  Assert.True(f.Visible)
+                                 ' a name the copy fails on is refused, and the program goes on with its data
+                                 name.Text = "myTeasy 12/2026"
+                                 Assert.Contains(int_pW_LanguageText.getMessage("msgErr_MakeBackup"), PressOk(f))
+                                 Assert.Equal(3, CInt(StartTests.Scalar("select count(*) from tblTimeSheet")))
                                  name.Text = "myTeasy_j13"
                                  Assert.Contains(done, PressOk(f))
                              End Sub)
@@ -236,7 +246,13 @@ Public Class FileMenuTests
 
                  Database(1, Sub(f)
                                  Assert.Contains("myTeasy_j13r.sdf", CType(f.detView.Items("cbxFiles"), ItemComboBox).StringData)
+                                 ' a listed backup that is gone by then is refused, and the data stays usable
+                                 IO.File.Copy(backup, backup & ".away", True)
+                                 IO.File.Delete(backup)
                                  f.detView.Items("cbxFiles").Text = "myTeasy_j13r.sdf"
+                                 Assert.Contains(int_pW_LanguageText.getMessage("msgErr_RestoreBackup"), PressOk(f))
+                                 Assert.Equal(1, CInt(StartTests.Scalar("select count(*) from tblDay")))
+                                 IO.File.Move(backup & ".away", backup)
                                  Assert.Contains(int_pW_LanguageText.getMessage("msgDBDone"), PressOk(f))
                              End Sub)
                  Assert.Equal(3, CInt(StartTests.Scalar("select count(*) from tblTimeSheet")))

@@ -23,6 +23,12 @@ Public Class SqlCeConnection
         _tables.Clear()
     End Sub
 
+    Public ReadOnly Property State As ConnectionState
+        Get
+            Return If(_native Is Nothing, ConnectionState.Closed, ConnectionState.Open)
+        End Get
+    End Property
+
     Friend ReadOnly Property Native As SqliteConnection
         Get
             Return _native
