@@ -146,7 +146,7 @@ Public Class frm_Settings
                 End If
         End Select
         'Cancel editing
-        If InputPanel1.Enabled Then InputPanel1.Enabled = False
+        If InputPanel1.Enabled AndAlso Not e.Cancel Then InputPanel1.Enabled = False
     End Sub
 #Region "Check the saving conditions"
     Function checkData() As Boolean

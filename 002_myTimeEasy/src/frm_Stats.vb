@@ -167,7 +167,7 @@ Public Class frm_Stats
         cmd_SQL.Dispose()
         cmd_SQL = Nothing
 
-        cmdR_SQL.Dispose()
+        If cmdR_SQL IsNot Nothing Then cmdR_SQL.Dispose()
         cmdR_SQL = Nothing
     End Sub
 
@@ -199,7 +199,7 @@ Public Class frm_Stats
         cmd_SQL.Dispose()
         cmd_SQL = Nothing
 
-        cmdR_SQL.Dispose()
+        If cmdR_SQL IsNot Nothing Then cmdR_SQL.Dispose()
         cmdR_SQL = Nothing
     End Sub
 
@@ -238,7 +238,7 @@ Public Class frm_Stats
         cmd_SQL.Dispose()
         cmd_SQL = Nothing
 
-        cmdR_SQL.Dispose()
+        If cmdR_SQL IsNot Nothing Then cmdR_SQL.Dispose()
         cmdR_SQL = Nothing
 
     End Sub

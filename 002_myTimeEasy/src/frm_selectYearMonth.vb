@@ -127,7 +127,7 @@ Public Class frm_selectYearMonth
                 End Try
         End Select
 
-        adbReader.Close()
+        If adbReader IsNot Nothing Then adbReader.Close()
 
     End Sub
     Private Function GetIcon(ByVal name As String) As Icon

@@ -309,8 +309,9 @@ Public Class int_pW_Database
     End Function
 
     ''' <summary>
-    ''' True opens a new connection and returns False on any error; False closes the current one and
-    ''' ignores errors. The constructor does not check the result.
+    ''' True opens a new connection; when it cannot be opened, the error screen shows why and the
+    ''' result is False. False closes the current one and ignores errors. The constructor does not
+    ''' check the result.
     ''' </summary>
     Private Function connectDataBase(ByVal boolStatus As Boolean) As Boolean
         If (boolStatus = True) Then
@@ -322,7 +323,12 @@ Public Class int_pW_Database
                 Me.conDatabase.Open()
 
                 connectDataBase = True
-            Catch expSQL As System.Exception
+            Catch expSQL As SqlCeException
+                wkExceptionModule = Me.GetType.FullName.ToString
+                wkExceptionAction = "open database"
+                wkSQLException = expSQL
+
+                frmError.ShowDialog()
                 connectDataBase = False
             End Try
         ElseIf (boolStatus = False) Then
@@ -341,7 +347,13 @@ Public Class int_pW_Database
         Try
             cmd = New SqlCeCommand("SELECT * FROM tblSettings", conDatabase)
             rdr = cmd.ExecuteReader()
-        Catch expSQL As System.Exception
+        Catch expSQL As SqlCeException
+            wkExceptionModule = Me.GetType.FullName.ToString
+            wkExceptionAction = "select tblSettings"
+            wkSQLException = expSQL
+
+            frmError.ShowDialog()
+            Exit Sub
         End Try
 
         ' If tblSettings holds several rows, the version of the last row read is kept.
