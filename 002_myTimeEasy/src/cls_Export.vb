@@ -221,9 +221,9 @@ Public Class cls_Export
                 If SdrHeaders IsNot Nothing Then SdrHeaders.Close()
                 ' StreamWriter(path) writes UTF-8 as declared in the XML prolog and replaces any
                 ' existing file of that name.
-                Dim swExportFile = New StreamWriter(dlgSave.FileName)
-                swExportFile.Write(strExportfile)
-                swExportFile.Close()
+                Using swExportFile = New StreamWriter(dlgSave.FileName)
+                    swExportFile.Write(strExportfile)
+                End Using
                 Export = True
             Catch ex As Exception
                 ' Kept so the caller can show why the export failed after getting False.

@@ -671,6 +671,7 @@ Public Class frm_CategorysNew
             wkNextKey = DR.GetInt32(1)
 
             tmpKeyWrite = wkNextKey + 1
+            DR.Close()
 
         Catch exc As SqlCeException
             MessageBox.Show(exc.Message)

@@ -387,10 +387,11 @@ Public Class frm_Database
     Public Function CleanDB(ByVal strFilePath As String, ByVal strPass As String) As Boolean
 
         Try
-            Dim objSQLCE As New SqlCeEngine("Data Source = " & strFilePath & "; password = " & strPass)
-            ' Compact writes a compacted copy to a ".tmp" file next to the source. The original is
-            ' then deleted and the copy renamed into its place, so the path stays the same.
-            objSQLCE.Compact("Data Source=" & strFilePath & ".tmp;password=" & strPass)
+            Using objSQLCE As New SqlCeEngine("Data Source = " & strFilePath & "; password = " & strPass)
+                ' Compact writes a compacted copy to a ".tmp" file next to the source. The original is
+                ' then deleted and the copy renamed into its place, so the path stays the same.
+                objSQLCE.Compact("Data Source=" & strFilePath & ".tmp;password=" & strPass)
+            End Using
             File.Delete(strFilePath)
             File.Move(strFilePath & ".tmp", strFilePath)
 

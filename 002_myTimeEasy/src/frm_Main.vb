@@ -551,6 +551,8 @@ Public Class frm_Main
     Public Sub setToolbar()
         Select Case swtToolbar
             Case tbarType.help
+                ' The list of the previous call is released before its replacement.
+                If Me.imgLst_Icons IsNot Nothing Then Me.imgLst_Icons.Dispose()
                 Me.imgLst_Icons = New ImageList
                 Me.imgLst_Icons.Images.Add(Me.GetIcon("help2"))
 
@@ -570,6 +572,7 @@ Public Class frm_Main
                 ' next call builds the toolbar again.
                 If swtDisposeControl = False Then
                     Me.MinimizeBox = False
+                    If Me.imgLst_Icons IsNot Nothing Then Me.imgLst_Icons.Dispose()
                     Me.imgLst_Icons = New ImageList
                     Me.imgLst_Icons.Images.Add(Me.GetIcon("cancel"))
                     Me.imgLst_Icons.Images.Add(Me.GetIcon("check"))
@@ -834,9 +837,11 @@ Public Class frm_Main
                 Select Case e.RowIndex
                     Case 0
                         'First Steps
+                        ' The help leaves the mode as it was, so it still matches the shown list.
+                        Dim wkCoreSystem As coreSystemType = swtCoreSystem
                         swGlobalHelp = swGlobalHelpEnum.FirstRun
                         frmHelp.ShowDialog()
-                        swtCoreSystem = coreSystemType.zeiterfassung
+                        swtCoreSystem = wkCoreSystem
                     Case 1
                         'Settings Colors
                         Cursor.Current = Cursors.WaitCursor
@@ -858,19 +863,23 @@ Public Class frm_Main
         wkMenuIndex = 0
     End Sub
     ''' <summary>
-    ''' Losing focus closes the popup without resetting wkMenuIndex.
+    ''' Losing focus closes the popup and resets wkMenuIndex, so the next top-menu click opens it.
     ''' </summary>
     Private Sub advL_MenuSys_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles advL_MenuSys.LostFocus
         Me.advL_MenuSys.Visible = False
+        wkMenuIndex = 0
     End Sub
     Private Sub mwLbl_AdvlHeader_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mwLbl_AdvlHeader.Click
         Me.advL_MenuSys.Visible = False
+        wkMenuIndex = 0
     End Sub
     Private Sub pnlControlAdvL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pnlControlAdvL.Click
         Me.advL_MenuSys.Visible = False
+        wkMenuIndex = 0
     End Sub
     Private Sub advL_timeSheet_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles advL_timeSheet.Click
         Me.advL_MenuSys.Visible = False
+        wkMenuIndex = 0
     End Sub
 
 #Region "Month til Dato"
@@ -926,10 +935,10 @@ Public Class frm_Main
             Cursor.Current = Cursors.Default
         End Try
         If frmDateSelect.DialogResult = DialogResult.OK Then
-            ' An unset or too early choice falls back to today. Otherwise the chosen date is used
-            ' as the range start as it is.
+            ' An unset or too early choice falls back to the 1st of this month. Otherwise the
+            ' chosen date is used as the range start as it is.
             If choosenDate < Date.Parse("2000-01-01") Then
-                choosenDate = Date.Today
+                choosenDate = Date.Today.AddDays(1 - Date.Today.Day)
             End If
             wkTo = choosenDate.AddMonths(1)
             wkFrom = choosenDate
@@ -951,9 +960,8 @@ Public Class frm_Main
                 swtAction = 0
                 newDateTimeFrom = Date.Today
                 ' A new entry defaults to today unless today lies in a different month from the
-                ' one shown; then it takes actDate. Only the month number is compared, not the
-                ' year.
-                If newDateTimeFrom.Month <> actDate.Month Then
+                ' one shown; then it takes actDate.
+                If newDateTimeFrom.Month <> actDate.Month OrElse newDateTimeFrom.Year <> actDate.Year Then
                     newDateTimeFrom = actDate
                 End If
                 Me.newPosition()

@@ -102,7 +102,7 @@ Public Class frm_Settings
 
     Public Sub setScreenData()
         dtlvSettingsEdit.Items.Item("fldPlanzeit").Text = _
-           Format(CType(actPlanZeit, Date), "HH:mm")
+           Format(CType(actPlanZeit, Date), "HH:mm").Replace(System.Globalization.DateTimeFormatInfo.CurrentInfo.TimeSeparator, ":")
         dtlvSettingsEdit.Items.Item("fldSamstag").Value = actPlanSamstag
         dtlvSettingsEdit.Items.Item("fldSonntag").Value = actPlanSonntag
         ' The ":" in a format string becomes the culture's time separator, so it is put back to a
@@ -202,6 +202,8 @@ Public Class frm_Settings
             wkExceptionAction = "update tblSettings"
             wkSQLException = SqlExc
             frmError.ShowDialog()
+        Finally
+            If sqlCmd IsNot Nothing Then sqlCmd.Dispose()
         End Try
 
 

@@ -373,6 +373,7 @@ Public Class frm_Stats
         Catch ex As Exception
         End Try
 
+        adp_SQL.Dispose()
         adp_SQL = New SqlCeDataAdapter(string_sqltimeperDay, DBaseHandling.conDatabase)
         adp_SQL.Fill(dset, "tblStatistics")
         ' Both columns are added together on the first run. On later runs the first Add fails, and

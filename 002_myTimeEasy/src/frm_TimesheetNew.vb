@@ -408,7 +408,10 @@ Public Class frm_TimesheetNew
 
                     Next
                 Catch ex As System.Data.SqlServerCe.SqlCeException
+                    ' Without the overlap check the entry is not stored.
                     MessageBox.Show(ex.Message)
+                    swtInsert = False
+                    Exit Sub
                 End Try
 
                 '>>>>>>>>>>>>>>>>>> insert day table

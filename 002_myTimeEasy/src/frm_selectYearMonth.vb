@@ -128,6 +128,7 @@ Public Class frm_selectYearMonth
         End Select
 
         If adbReader IsNot Nothing Then adbReader.Close()
+        If adbCmd IsNot Nothing Then adbCmd.Dispose()
 
     End Sub
     Private Function GetIcon(ByVal name As String) As Icon

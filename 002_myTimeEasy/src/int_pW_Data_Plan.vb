@@ -189,6 +189,11 @@ Public Class int_pW_Data_Plan
             dtr.Close()
 
         Catch exc As Exception
+            ' A failed sum shows its message, closes the readers and leaves the day's plan row as it was.
+            MessageBox.Show(exc.Message, "update tblPlan")
+            If dtrCust IsNot Nothing Then dtrCust.Close()
+            If dtr IsNot Nothing Then dtr.Close()
+            Exit Function
         End Try
 
         Try
@@ -252,6 +257,10 @@ Public Class int_pW_Data_Plan
             ' As in insertPlanDaten, a failure that is no database error shows its message.
             wkSQLException = TryCast(exc, SqlCeException)
             If wkSQLException Is Nothing Then MessageBox.Show(exc.Message, wkExceptionAction) Else frmError.ShowDialog()
+            ' As in updatePlanDaten, a failed sum leaves the day's plan row as it was.
+            If dtrCust IsNot Nothing Then dtrCust.Close()
+            If dtr IsNot Nothing Then dtr.Close()
+            Exit Function
         End Try
 
         Try
@@ -378,9 +387,11 @@ Public Class int_pW_Data_Plan
             cmdSQL.Parameters.Add(New SqlCeParameter("@Tag", Format(wkDate, "s").Substring(0, 10)))
             dtr = cmdSQL.ExecuteReader
 
-            ' Returns fldPlan of the first matching row and leaves the reader open in that case.
+            ' Returns fldPlan of the first matching row, closing the reader first.
             Do While dtr.Read
-                Return CType(dtr("fldPlan"), String)
+                checkPlandatenTag = CType(dtr("fldPlan"), String)
+                dtr.Close()
+                Return checkPlandatenTag
             Loop
             dtr.Close()
         Catch exc As SqlCeException

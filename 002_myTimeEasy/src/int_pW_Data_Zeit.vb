@@ -160,6 +160,7 @@ Public Class int_pW_Data_Zeit
                     Loop
                     dtr.Close()
                 Catch ex As SqlCeException
+                    If dtr IsNot Nothing Then dtr.Close()
                     wkExceptionModule = Me.GetType.FullName.ToString
                     wkExceptionAction = "duplicate tblTimesheet"
                     wkSQLException = ex
