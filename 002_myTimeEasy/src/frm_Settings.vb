@@ -198,7 +198,7 @@ Public Class frm_Settings
             actSound = CBool(dtlvSettingsEdit.Items.Item("fldSound").Value)
 
         Catch SqlExc As SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString
+            wkExceptionModule = Me.GetType.FullName
             wkExceptionAction = "update tblSettings"
             wkSQLException = SqlExc
             frmError.ShowDialog()

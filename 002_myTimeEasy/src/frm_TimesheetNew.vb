@@ -501,7 +501,7 @@ Public Class frm_TimesheetNew
                         ' either insert leaves it as it was, so Closing keeps the form open.
                         swtInsert = True
                     Catch ex As System.Data.SqlServerCe.SqlCeException
-                        modMain.wkExceptionModule = Me.GetType.FullName.ToString
+                        modMain.wkExceptionModule = Me.GetType.FullName
                         modMain.wkExceptionAction = "insert table day"
 
                         modMain.wkSQLException = ex
@@ -510,7 +510,7 @@ Public Class frm_TimesheetNew
                         frmError.Dispose()
                     End Try
                 Catch ex As System.Data.SqlServerCe.SqlCeException
-                    modMain.wkExceptionModule = Me.GetType.FullName.ToString
+                    modMain.wkExceptionModule = Me.GetType.FullName
                     modMain.wkExceptionAction = "insert table timesheet"
 
                     modMain.wkSQLException = ex
@@ -598,7 +598,7 @@ Public Class frm_TimesheetNew
 
                 int_pW_Zeit.updateTag(fromDate)
             Catch ex As System.Data.SqlServerCe.SqlCeException
-                modMain.wkExceptionModule = Me.GetType.FullName.ToString
+                modMain.wkExceptionModule = Me.GetType.FullName
                 modMain.wkExceptionAction = "update tblTimeSheet Position"
 
                 modMain.wkSQLException = ex

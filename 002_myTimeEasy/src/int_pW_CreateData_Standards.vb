@@ -103,7 +103,7 @@ Public Class int_pW_CreateData_Standards
         Catch ex As SqlServerCe.SqlCeException
             ' These shared fields are filled before the dialog opens. frmError is one instance
             ' that is reused for every ShowDialog in this class.
-            wkExceptionModule = Me.GetType.FullName.ToString()
+            wkExceptionModule = Me.GetType.FullName()
             wkExceptionAction = "insert standard customer"
             wkSQLException = ex
             frmError.ShowDialog()
@@ -132,7 +132,7 @@ Public Class int_pW_CreateData_Standards
             cmdInsert = New SqlServerCe.SqlCeCommand(sSQL, condatabase)
             cmdInsert.ExecuteNonQuery()
         Catch ex As SqlServerCe.SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString()
+            wkExceptionModule = Me.GetType.FullName()
             wkExceptionAction = "insert standard project"
             wkSQLException = ex
             frmError.ShowDialog()
@@ -161,7 +161,7 @@ Public Class int_pW_CreateData_Standards
             cmdInsert = New SqlServerCe.SqlCeCommand(sSQL, condatabase)
             cmdInsert.ExecuteNonQuery()
         Catch ex As SqlServerCe.SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString()
+            wkExceptionModule = Me.GetType.FullName()
             wkExceptionAction = "insert standard contract"
             wkSQLException = ex
             frmError.ShowDialog()
@@ -213,7 +213,7 @@ Public Class int_pW_CreateData_Standards
             cmdInsert = New SqlServerCe.SqlCeCommand(sSQL, condatabase)
             cmdInsert.ExecuteNonQuery()
         Catch ex As SqlServerCe.SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString()
+            wkExceptionModule = Me.GetType.FullName()
             wkExceptionAction = "insert standard work"
             wkSQLException = ex
             frmError.ShowDialog()
@@ -291,7 +291,7 @@ Public Class int_pW_CreateData_Standards
             cmdInsert.ExecuteNonQuery()
 
         Catch ex As SqlServerCe.SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString()
+            wkExceptionModule = Me.GetType.FullName()
             wkExceptionAction = "insert standard work"
             wkSQLException = ex
             frmError.ShowDialog()
@@ -325,7 +325,7 @@ Public Class int_pW_CreateData_Standards
             cmdInsert = New SqlServerCe.SqlCeCommand(sSQL, condatabase)
             cmdInsert.ExecuteNonQuery()
         Catch ex As SqlServerCe.SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString()
+            wkExceptionModule = Me.GetType.FullName()
             wkExceptionAction = "insert daily values"
             wkSQLException = ex
             frmError.ShowDialog()
@@ -414,7 +414,7 @@ Public Class int_pW_CreateData_Standards
 
 
         Catch ex As SqlServerCe.SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString()
+            wkExceptionModule = Me.GetType.FullName()
             wkExceptionAction = "insert system table"
             wkSQLException = ex
             frmError.ShowDialog()
@@ -457,7 +457,7 @@ Public Class int_pW_CreateData_Standards
             cmdInsert = New SqlServerCe.SqlCeCommand(sSQL, condatabase)
             cmdInsert.ExecuteNonQuery()
         Catch ex As SqlServerCe.SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString()
+            wkExceptionModule = Me.GetType.FullName()
             wkExceptionAction = "insert standard project"
             wkSQLException = ex
             frmError.ShowDialog()
@@ -485,7 +485,7 @@ Public Class int_pW_CreateData_Standards
             cmdInsert = New SqlServerCe.SqlCeCommand(sSQL, condatabase)
             cmdInsert.ExecuteNonQuery()
         Catch ex As SqlServerCe.SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString()
+            wkExceptionModule = Me.GetType.FullName()
             wkExceptionAction = "insert standard contract"
             wkSQLException = ex
             frmError.ShowDialog()
@@ -561,7 +561,7 @@ Public Class int_pW_CreateData_Standards
             cmdInsert.ExecuteNonQuery()
 
         Catch ex As SqlServerCe.SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString()
+            wkExceptionModule = Me.GetType.FullName()
             wkExceptionAction = "insert standard work"
             wkSQLException = ex
             frmError.ShowDialog()

@@ -161,7 +161,7 @@ Public Class int_pW_Data_Zeit
                     dtr.Close()
                 Catch ex As SqlCeException
                     If dtr IsNot Nothing Then dtr.Close()
-                    wkExceptionModule = Me.GetType.FullName.ToString
+                    wkExceptionModule = Me.GetType.FullName
                     wkExceptionAction = "duplicate tblTimesheet"
                     wkSQLException = ex
                     frmError.ShowDialog()
@@ -200,7 +200,7 @@ Public Class int_pW_Data_Zeit
             End Try
             dtr.Close()
         Catch ex As SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString
+            wkExceptionModule = Me.GetType.FullName
             wkExceptionAction = "get last day entry"
             wkSQLException = ex
             frmError.ShowDialog()
@@ -247,7 +247,7 @@ Public Class int_pW_Data_Zeit
             Call int_pW_Plan.updatePlanDatenDiff(wkDate, wkTotal)
 
         Catch ex As SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString
+            wkExceptionModule = Me.GetType.FullName
             wkExceptionAction = "duplicate tblTimesheet"
             wkSQLException = ex
             frmError.ShowDialog()
@@ -280,14 +280,14 @@ Public Class int_pW_Data_Zeit
                 cmdSQL = New SqlCeCommand(sSQL, DBaseHandling.conDatabase)
                 cmdSQL.ExecuteNonQuery()
             Catch ex As SqlCeException
-                wkExceptionModule = Me.GetType.FullName.ToString
+                wkExceptionModule = Me.GetType.FullName
                 wkExceptionAction = "update tblDay timediff"
                 wkSQLException = ex
                 frmError.ShowDialog()
             End Try
 
         Catch ex As SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString
+            wkExceptionModule = Me.GetType.FullName
             wkExceptionAction = "get tblTimesheet total Time"
             wkSQLException = ex
             frmError.ShowDialog()
@@ -319,7 +319,7 @@ Public Class int_pW_Data_Zeit
             Loop
             dtr.Close()
         Catch ex As SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString
+            wkExceptionModule = Me.GetType.FullName
             wkExceptionAction = "gcompute diff time"
             wkSQLException = ex
             frmError.ShowDialog()
@@ -347,7 +347,7 @@ Public Class int_pW_Data_Zeit
             Loop
             dtr.Close()
         Catch ex As SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString
+            wkExceptionModule = Me.GetType.FullName
             wkExceptionAction = "get last entry position"
             wkSQLException = ex
             frmError.ShowDialog()
@@ -461,7 +461,7 @@ Public Class int_pW_Data_Zeit
             Next
 
         Catch ex As SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString
+            wkExceptionModule = Me.GetType.FullName
             wkExceptionAction = "generate invoiceData"
             wkSQLException = ex
             frmError.ShowDialog()
@@ -573,7 +573,7 @@ Public Class int_pW_Data_Zeit
             cmdSQL.ExecuteNonQuery()
 
         Catch ex As SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString
+            wkExceptionModule = Me.GetType.FullName
             wkExceptionAction = "update invoiceData"
             wkSQLException = ex
             frmError.ShowDialog()
@@ -626,7 +626,7 @@ Public Class int_pW_Data_Zeit
             cmdSQL.ExecuteNonQuery()
 
         Catch ex As SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString
+            wkExceptionModule = Me.GetType.FullName
             wkExceptionAction = "insert invoiceData"
             wkSQLException = ex
             frmError.ShowDialog()
@@ -646,7 +646,7 @@ Public Class int_pW_Data_Zeit
             cmdSQL.ExecuteNonQuery()
 
         Catch ex As SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString
+            wkExceptionModule = Me.GetType.FullName
             wkExceptionAction = "delete tblInvoice"
             wkSQLException = ex
             frmError.ShowDialog()
@@ -764,7 +764,7 @@ Public Class int_pW_Data_Zeit
             Next
 
         Catch ex As SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString
+            wkExceptionModule = Me.GetType.FullName
             wkExceptionAction = "generate workheader"
             wkSQLException = ex
             frmError.ShowDialog()
@@ -807,7 +807,7 @@ Public Class int_pW_Data_Zeit
             cmdSQL.ExecuteNonQuery()
 
         Catch ex As SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString
+            wkExceptionModule = Me.GetType.FullName
             wkExceptionAction = "update workHeader"
             wkSQLException = ex
             frmError.ShowDialog()
@@ -828,7 +828,7 @@ Public Class int_pW_Data_Zeit
             cmdSQL.ExecuteNonQuery()
 
         Catch ex As SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString
+            wkExceptionModule = Me.GetType.FullName
             wkExceptionAction = "insert workHeader"
             wkSQLException = ex
             frmError.ShowDialog()
@@ -845,7 +845,7 @@ Public Class int_pW_Data_Zeit
             cmdSQL.ExecuteNonQuery()
 
         Catch ex As SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString
+            wkExceptionModule = Me.GetType.FullName
             wkExceptionAction = "delete tblWorkHeader"
             wkSQLException = ex
             frmError.ShowDialog()
@@ -895,7 +895,7 @@ Public Class int_pW_Data_Zeit
             Next
 
         Catch ex As SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString
+            wkExceptionModule = Me.GetType.FullName
             wkExceptionAction = "generate workheader"
             wkSQLException = ex
             frmError.ShowDialog()
@@ -938,7 +938,7 @@ Public Class int_pW_Data_Zeit
             cmdSQL.ExecuteNonQuery()
 
         Catch ex As SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString
+            wkExceptionModule = Me.GetType.FullName
             wkExceptionAction = "update costHeader"
             wkSQLException = ex
             frmError.ShowDialog()
@@ -960,7 +960,7 @@ Public Class int_pW_Data_Zeit
             cmdSQL.ExecuteNonQuery()
 
         Catch ex As SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString
+            wkExceptionModule = Me.GetType.FullName
             wkExceptionAction = "insert costHeader"
             wkSQLException = ex
             frmError.ShowDialog()
@@ -980,7 +980,7 @@ Public Class int_pW_Data_Zeit
             cmdSQL.ExecuteNonQuery()
 
         Catch ex As SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString
+            wkExceptionModule = Me.GetType.FullName
             wkExceptionAction = "delete tblWorkHeader"
             wkSQLException = ex
             frmError.ShowDialog()

@@ -300,7 +300,7 @@ Public Class int_pW_Database
 
             createDatabase = True
         Catch expSQL As SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString
+            wkExceptionModule = Me.GetType.FullName
             wkSQLException = expSQL
 
             frmError.ShowDialog()
@@ -324,7 +324,7 @@ Public Class int_pW_Database
 
                 connectDataBase = True
             Catch expSQL As SqlCeException
-                wkExceptionModule = Me.GetType.FullName.ToString
+                wkExceptionModule = Me.GetType.FullName
                 wkExceptionAction = "open database"
                 wkSQLException = expSQL
 
@@ -348,7 +348,7 @@ Public Class int_pW_Database
             cmd = New SqlCeCommand("SELECT * FROM tblSettings", conDatabase)
             rdr = cmd.ExecuteReader()
         Catch expSQL As SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString
+            wkExceptionModule = Me.GetType.FullName
             wkExceptionAction = "select tblSettings"
             wkSQLException = expSQL
 
@@ -395,7 +395,7 @@ Public Class int_pW_Database
             cmd.Parameters.Add(New SqlCeParameter("@Version", actVersion))
             cmd.ExecuteNonQuery()
         Catch expSQL As SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString
+            wkExceptionModule = Me.GetType.FullName
             wkExceptionAction = "update tblSettings"
             wkSQLException = expSQL
 
