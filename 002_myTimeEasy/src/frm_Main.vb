@@ -155,8 +155,8 @@ Public Class frm_Main
         ' The "s" pattern gives yyyy-MM-ddTHH:mm:ss, whose text order matches date order. It is
         ' used with >= from and < to, so the upper bound, the first of the next month, is
         ' excluded.
-        strFrom = Format(wkFrom1, "s").ToString
-        strTo = Format(wkTo1, "s").ToString
+        strFrom = Format(wkFrom1, "s")
+        strTo = Format(wkTo1, "s")
         Select Case swtCoreSystem
             Case coreSystemType.zeiterfassung
                 Try
@@ -384,7 +384,6 @@ Public Class frm_Main
         Dim dta As Data.DataTable
         Dim idx1 As Integer
         idx1 = idx
-        dta = New Data.DataTable
         ' Outside time-recording mode, or after a query error, the overload returns Nothing.
         dta = loadTimesheet(wkDate)
         For Each dr In dta.Rows
@@ -403,10 +402,8 @@ Public Class frm_Main
     Private Function loadTimesheet(ByVal wkSelectedDatum As Date) As System.Data.DataTable
         Dim selSql As String
         Dim dta As System.Data.DataTable
-        Dim dta2 As System.Data.DataTable
         Dim wkDate As String
         dta = New System.Data.DataTable
-        dta2 = New System.Data.DataTable
         ' The day key is the first 10 characters of the "s" text, yyyy-MM-dd. Convert style 20
         ' renders fldFrom as yyyy-mm-dd hh:mi:ss, whose first 10 characters are the same key, so
         ' every entry starting that day matches whatever its time.
@@ -425,7 +422,7 @@ Public Class frm_Main
                 Catch ex As SqlServerCe.SqlCeException
                     ' frmError reads the module, action and exception from these shared fields, so
                     ' they are set before it is shown.
-                    wkExceptionModule = Me.GetType.FullName.ToString
+                    wkExceptionModule = Me.GetType.FullName
                     wkExceptionAction = "select tblTimeSheet"
                     wkSQLException = ex
                     frmError.ShowDialog()
@@ -532,11 +529,9 @@ Public Class frm_Main
     Function GetIcon(ByVal name As String) As System.Drawing.Icon
         Dim MyAssembly As System.Reflection.Assembly
         Dim myStream As System.IO.Stream
-        Dim MyIcon As System.Drawing.Icon
         MyAssembly = System.Reflection.Assembly.GetExecutingAssembly()
         myStream = MyAssembly.GetManifestResourceStream(MyAssembly.GetName().Name & "." & name & ".ico")
-        MyIcon = New System.Drawing.Icon(myStream)
-        Return MyIcon
+        Return New System.Drawing.Icon(myStream)
     End Function
     Enum tbarType
         help
@@ -1081,7 +1076,7 @@ Public Class frm_Main
             ' A failed delete stops here, so the day is not recomputed.
             Exit Sub
         End Try
-        Dim dta As New System.Data.DataTable
+        Dim dta As System.Data.DataTable
         dta = loadTimesheet(wkDate)
         If dta.Rows.Count = 0 Then
             Me.deleteDay(wkDate)
@@ -1179,11 +1174,10 @@ Public Class frm_Main
                     ' "0:00" remains when no tblDay row exists for the day, and the difference
                     ' then stays zero.
                     If wkIstString <> "0:00" Then
-                        ' wkIst is read from the planned-time field and wkPlan from the day's
-                        ' actual time, so the difference is actual minus plan.
-                        wkIst = CDate(dtlvPlanEdit.Items("fldPlanzeit").Text)
-                        wkPlan = CDate(wkIstString)
-                        wkIstDiff = wkPlan.Subtract(wkIst)
+                        ' The difference is actual minus plan.
+                        wkPlan = CDate(dtlvPlanEdit.Items("fldPlanzeit").Text)
+                        wkIst = CDate(wkIstString)
+                        wkIstDiff = wkIst.Subtract(wkPlan)
                     End If
                     ' Insert errors are ignored, so the remaining days are still written.
                     Try
@@ -1340,7 +1334,7 @@ Public Class frm_Main
     ''' </summary>
     Public Function MakeDBMoney(ByVal Value As String) As String
         Dim wkValue As String
-        wkValue = Format(Value, "General Number").ToString
+        wkValue = Format(Value, "General Number")
         wkValue = wkValue.Replace(intDecimal, ".")
         MakeDBMoney = wkValue
     End Function
@@ -1376,7 +1370,7 @@ Public Class frm_Main
                         ' does not change the shown month.
                         wkFromSave = wkFrom
                         wkToSave = wkTo
-                        Dim result As DialogResult = Me.frmTimeNew.ShowDialog()
+                        Me.frmTimeNew.ShowDialog()
                         wkFrom = wkFromSave
                         wkTo = wkToSave
                         Me.loadTimesheet()
@@ -1452,11 +1446,11 @@ Public Class frm_Main
         Dim wkIst As Date
         Dim cmd As SqlServerCe.SqlCeCommand
         Dim updSql As String
-        wkIst = CDate(Me.detViewEditData.Items("fldTime").Text)
-        ' The difference is column 2 of the plan row minus the edited time, cut to hh:mm as in
-        ' insertPlan: 07:30 minus 08:00 is stored as "-00:30".
-        wkPlan = CDate(Me.advl_Plan.DataRows(wkDataRowIdx).Item(2))
-        wkDiff = wkPlan.Subtract(wkIst)
+        wkPlan = CDate(Me.detViewEditData.Items("fldTime").Text)
+        ' The difference is the actual time, column 2 of the plan row, minus the edited plan time,
+        ' cut to hh:mm as in insertPlan: 07:30 minus 08:00 is stored as "-00:30".
+        wkIst = CDate(Me.advl_Plan.DataRows(wkDataRowIdx).Item(2))
+        wkDiff = wkIst.Subtract(wkPlan)
         updSql = "UPDATE tblDayPlan SET fldPlan = @plan "
         updSql = updSql & " ,fldDiff = @diff"
         ' Matches the plan row by day, using the same yyyy-MM-dd key as the time-sheet queries.

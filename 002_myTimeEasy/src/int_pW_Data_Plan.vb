@@ -27,18 +27,15 @@ Public Class int_pW_Data_Plan
             Return False
         End If
 
-        Dim wkPlan As String
         Dim wkTimeSpan As TimeSpan
-        Dim wkTimeSpanPlan As TimeSpan
+        Dim wkTimeSpanIst As TimeSpan
         Dim wkIsDayOn As Boolean
         Dim tmpDatePlan As DateTime
         Dim tmpDateItem As DateTime
-        Dim tmpDiffTSpan As DateTime
 
         Dim SamstagPlan As Boolean
         Dim SonntagPlan As Boolean
 
-        Dim OnOff As String = "True"
         ' The weekend flags and the target time come from the edit list on the main form, so it
         ' must be filled before this runs.
         SamstagPlan = CType(frmMain.dtlvPlanEdit.Items("fldSamstag").Value, Boolean)
@@ -49,34 +46,32 @@ Public Class int_pW_Data_Plan
         ' Builds one tblDayPlan row per planned day. Days without a row are never compared later,
         ' because updates only touch existing rows.
         For intI = 1 To daysInMonth
-            wkTimeSpanPlan = TimeSpan.Zero
-            wkPlan = "0:00"
+            wkTimeSpanIst = TimeSpan.Zero
             wkTimeSpan = New TimeSpan()
 
             ''
             '' prüfen ob Werktag
             tmpDatePlan = New DateTime(wkDate.Year, wkDate.Month, intI)
-            ' DayOfWeek runs from 0 (Sunday) to 6 (Saturday), so every day sets wkIsDayOn. Monday
-            ' to Friday are always planned.
+            ' Every day sets wkIsDayOn. Monday to Friday are always planned.
             Select Case tmpDatePlan.DayOfWeek
-                Case 1
+                Case DayOfWeek.Monday
                     wkIsDayOn = True
-                Case 2
+                Case DayOfWeek.Tuesday
                     wkIsDayOn = True
-                Case 3
+                Case DayOfWeek.Wednesday
                     wkIsDayOn = True
-                Case 4
+                Case DayOfWeek.Thursday
                     wkIsDayOn = True
-                Case 5
+                Case DayOfWeek.Friday
                     wkIsDayOn = True
-                Case 6
+                Case DayOfWeek.Saturday
                     '' Samstag
                     If SamstagPlan = True Then
                         wkIsDayOn = True
                     Else
                         wkIsDayOn = False
                     End If
-                Case 0
+                Case DayOfWeek.Sunday
                     '' Sonntag
                     If SonntagPlan = True Then
                         wkIsDayOn = True
@@ -97,9 +92,6 @@ Public Class int_pW_Data_Plan
                     ' The day reader stays open while the customer query runs on the same
                     ' connection. Each customer reader is closed before the next timesheet row.
                     Do While dtr.Read
-                        ' wkPlan keeps the fldTimeDiff of the last timesheet row read for the day,
-                        ' of any customer. It stays "0:00" when the day has no bookings.
-                        wkPlan = CType(dtr("fldTimeDiff"), String)
                         sSQL = "Select fldCompanyName, fldKundenNr from tblKunden where fldCompanyName =  @Kunde"
                         cmdSQL = New SqlCeCommand(sSQL, DBaseHandling.conDatabase)
                         cmdSQL.Parameters.Add(New SqlCeParameter("@Kunde", dtr("fldCustomer")))
@@ -109,7 +101,7 @@ Public Class int_pW_Data_Plan
                             ' booked hours. Option Strict Off lets the field be compared with a
                             ' string here.
                             If dtrCust("fldKundenNr") = "True" Then
-                                wkTimeSpanPlan = CType(wkTimeSpanPlan.Add(TimeSpan.Parse(dtr("fldTimeDiff"))), TimeSpan)
+                                wkTimeSpanIst = wkTimeSpanIst.Add(TimeSpan.Parse(dtr("fldTimeDiff")))
                             End If
                         Loop
                         dtrCust.Close()
@@ -117,7 +109,7 @@ Public Class int_pW_Data_Plan
                     dtr.Close()
 
                 Catch exc As Exception
-                    wkExceptionModule = Me.GetType.FullName.ToString
+                    wkExceptionModule = Me.GetType.FullName
                     wkExceptionAction = "insert tblDayPlan"
                     ' A failure that is no database error, such as a time value that does not
                     ' convert, has no database details for the error display, so its message shows.
@@ -128,7 +120,7 @@ Public Class int_pW_Data_Plan
                 tmpDateItem = CType(frmMain.dtlvPlanEdit.Items("fldPlanzeit").Text, DateTime)
                 ' The difference is the counted sum minus the target, as updatePlanDaten stores it.
                 ' Example: bookings 6:00 + 3:00 against target "8:00" give 01:00.
-                wkTimeSpan = wkTimeSpanPlan.Subtract(tmpDateItem.TimeOfDay)
+                wkTimeSpan = wkTimeSpanIst.Subtract(tmpDateItem.TimeOfDay)
 
                 Try
                     sSQL = "INSERT INTO tblDayPlan ("
@@ -141,14 +133,14 @@ Public Class int_pW_Data_Plan
                     ' TimeSpan.ToString gives "hh:mm:ss", and cutting the last three characters
                     ' stores "hh:mm". Example: 7:30 becomes "07:30:00" and then "07:30"; a
                     ' negative value gives "-01:15".
-                    cmdSQL.Parameters.Add(New SqlCeParameter("@Ist", wkTimeSpanPlan.ToString.Substring(0, wkTimeSpanPlan.ToString.Length - 3)))
+                    cmdSQL.Parameters.Add(New SqlCeParameter("@Ist", wkTimeSpanIst.ToString.Substring(0, wkTimeSpanIst.ToString.Length - 3)))
                     cmdSQL.Parameters.Add(New SqlCeParameter("@Diff", wkTimeSpan.ToString.Substring(0, wkTimeSpan.ToString.Length - 3)))
                     cmdSQL.ExecuteNonQuery()
 
                 Catch exc As SqlCeException
-                    wkExceptionModule = Me.GetType.FullName.ToString
+                    wkExceptionModule = Me.GetType.FullName
                     wkExceptionAction = "insert tblDayPlan"
-                    wkSQLException = CType(exc, SqlCeException)
+                    wkSQLException = exc
                     frmError.ShowDialog()
                     ' The first failed insert ends the month. Rows already written for earlier
                     ' days stay in the table.
@@ -165,8 +157,8 @@ Public Class int_pW_Data_Plan
         '' Erste Ist berechnung
         ''
         Dim Plan As TimeSpan
-        Dim wkIst As TimeSpan
         Dim wkDiff As TimeSpan
+        Dim wkIst As TimeSpan
         Try
             sSQL = "Select fldTimeDiff, fldCustomer from tblTimesheet where Convert(nvarchar(10), fldFrom, 20) = @Tag"
             cmdSQL = New SqlCeCommand(sSQL, DBaseHandling.conDatabase)
@@ -180,8 +172,8 @@ Public Class int_pW_Data_Plan
                 dtrCust = cmdSQL.ExecuteReader
                 Do While dtrCust.Read
                     If dtrCust("fldKundenNr") = "True" Then
-                        wkIst = TimeSpan.Parse(dtr("fldTimeDiff").ToString)
-                        wkDiff = wkDiff.Add(wkIst)
+                        wkDiff = TimeSpan.Parse(dtr("fldTimeDiff").ToString)
+                        wkIst = wkIst.Add(wkDiff)
                     End If
                 Loop
                 dtrCust.Close()
@@ -200,24 +192,24 @@ Public Class int_pW_Data_Plan
             ' checkPlandatenTag returns Nothing when the day has no plan row. TimeSpan.Parse then
             ' throws, and the outer Catch skips the update without a message.
             Plan = TimeSpan.Parse(checkPlandatenTag(wkDate))
-            ' wkDiff holds the booked sum and wkIst is reused as booked minus target. Example:
+            ' wkIst holds the booked sum and wkDiff is reused as booked minus target. Example:
             ' 6:00 + 3:00 booked against 8:00 stores fldIst "09:00" and fldDiff "01:00".
-            wkIst = wkDiff.Subtract(Plan)
+            wkDiff = wkIst.Subtract(Plan)
             Try
                 sSQL = "Update tblDayPlan set "
                 sSQL += " fldIst = @Ist"
                 sSQL += " ,fldDiff = @Diff"
                 sSQL += " where Convert(nvarchar(10), fldFrom, 20) = @Tag"
                 cmdSQL = New SqlCeCommand(sSQL, DBaseHandling.conDatabase)
-                cmdSQL.Parameters.Add(New SqlCeParameter("@Ist", wkDiff.ToString.Substring(0, wkDiff.ToString.Length - 3)))
-                cmdSQL.Parameters.Add(New SqlCeParameter("@Diff", wkIst.ToString.Substring(0, wkIst.ToString.Length - 3)))
+                cmdSQL.Parameters.Add(New SqlCeParameter("@Ist", wkIst.ToString.Substring(0, wkIst.ToString.Length - 3)))
+                cmdSQL.Parameters.Add(New SqlCeParameter("@Diff", wkDiff.ToString.Substring(0, wkDiff.ToString.Length - 3)))
                 cmdSQL.Parameters.Add(New SqlCeParameter("@Tag", Format(wkDate, "s").Substring(0, 10)))
                 cmdSQL.ExecuteNonQuery()
 
             Catch exc As SqlCeException
-                wkExceptionModule = Me.GetType.FullName.ToString
+                wkExceptionModule = Me.GetType.FullName
                 wkExceptionAction = "update tblPlan"
-                wkSQLException = CType(exc, SqlCeException)
+                wkSQLException = exc
                 frmError.ShowDialog()
             End Try
         Catch exc As Exception
@@ -226,9 +218,8 @@ Public Class int_pW_Data_Plan
 
     Public Function updatePlanDatenDiff(ByVal wkDate As DateTime, ByVal wkIstDiff As TimeSpan)
         Dim Plan As TimeSpan
-        Dim wkIst As TimeSpan
         Dim wkDiff As TimeSpan
-        Dim wkIstDiff1 As TimeSpan
+        Dim wkIst As TimeSpan
 
         Try
             sSQL = "Select fldTimeDiff, fldCustomer from tblTimesheet where Convert(nvarchar(10), fldFrom, 20) = @Tag"
@@ -243,8 +234,8 @@ Public Class int_pW_Data_Plan
                 dtrCust = cmdSQL.ExecuteReader
                 Do While dtrCust.Read
                     If dtrCust("fldKundenNr") = "True" Then
+                        wkDiff = wkDiff.Add(TimeSpan.Parse(dtr("fldTimeDiff")))
                         wkIst = wkIst.Add(TimeSpan.Parse(dtr("fldTimeDiff")))
-                        wkIstDiff1 = wkIstDiff1.Add(TimeSpan.Parse(dtr("fldTimeDiff")))
                     End If
                 Loop
                 dtrCust.Close()
@@ -252,7 +243,7 @@ Public Class int_pW_Data_Plan
             dtr.Close()
 
         Catch exc As Exception
-            wkExceptionModule = Me.GetType.FullName.ToString
+            wkExceptionModule = Me.GetType.FullName
             wkExceptionAction = "insert tblDayPlan"
             ' As in insertPlanDaten, a failure that is no database error shows its message.
             wkSQLException = TryCast(exc, SqlCeException)
@@ -265,24 +256,24 @@ Public Class int_pW_Data_Plan
 
         Try
             Plan = TimeSpan.Parse(checkPlandatenTag(wkDate))
-            ' wkIst and wkIstDiff1 add up the same billable hours. wkIst then becomes the
-            ' difference to the target, while wkIstDiff1 stays the booked total.
-            wkIst = wkIst.Subtract(Plan)
+            ' wkDiff and wkIst add up the same billable hours. wkDiff then becomes the
+            ' difference to the target, while wkIst stays the booked total.
+            wkDiff = wkDiff.Subtract(Plan)
             Try
                 sSQL = "Update tblDayPlan set "
                 sSQL += " fldIst = @Ist"
                 sSQL += " ,fldDiff = @Diff"
                 sSQL += " where Convert(nvarchar(10), fldFrom, 20) = @Tag"
                 cmdSQL = New SqlCeCommand(sSQL, DBaseHandling.conDatabase)
-                cmdSQL.Parameters.Add(New SqlCeParameter("@Ist", wkIstDiff1.ToString.Substring(0, wkIstDiff1.ToString.Length - 3)))
-                cmdSQL.Parameters.Add(New SqlCeParameter("@Diff", wkIst.ToString.Substring(0, wkIst.ToString.Length - 3)))
+                cmdSQL.Parameters.Add(New SqlCeParameter("@Ist", wkIst.ToString.Substring(0, wkIst.ToString.Length - 3)))
+                cmdSQL.Parameters.Add(New SqlCeParameter("@Diff", wkDiff.ToString.Substring(0, wkDiff.ToString.Length - 3)))
                 cmdSQL.Parameters.Add(New SqlCeParameter("@Tag", Format(wkDate, "s").Substring(0, 10)))
                 cmdSQL.ExecuteNonQuery()
 
             Catch exc As SqlCeException
-                wkExceptionModule = Me.GetType.FullName.ToString
+                wkExceptionModule = Me.GetType.FullName
                 wkExceptionAction = "update tblPlan"
-                wkSQLException = CType(exc, SqlCeException)
+                wkSQLException = exc
                 frmError.ShowDialog()
             End Try
         Catch exc As Exception
@@ -299,15 +290,15 @@ Public Class int_pW_Data_Plan
         ''
         '' Sicherheitsabfrage starten.
         ''
-        Dim MsgBoxResult As DialogResult
+        Dim result As DialogResult
 
-        MsgBoxResult = MessageBox.Show(msgDelMessagePlan, _
+        result = MessageBox.Show(msgDelMessagePlan, _
                                        msgDelHeader, _
-                                        CType(MessageBoxButtons.YesNo, MessageBoxButtons), _
-                                        CType(MessageBoxIcon.Question, MessageBoxIcon), _
-                                        CType(MessageBoxDefaultButton.Button1, MessageBoxDefaultButton))
+                                        MessageBoxButtons.YesNo, _
+                                        MessageBoxIcon.Question, _
+                                        MessageBoxDefaultButton.Button1)
         ' Choosing No returns the function's default value, False, the same as a failed delete.
-        If MsgBoxResult = DialogResult.Yes Then
+        If result = DialogResult.Yes Then
             Try
                 ' nvarchar(7) and Substring(0, 7) both give "yyyy-MM", so the whole month is
                 ' deleted, not just one day.
@@ -317,9 +308,9 @@ Public Class int_pW_Data_Plan
                 cmdSQL.ExecuteNonQuery()
 
             Catch exc As SqlCeException
-                wkExceptionModule = Me.GetType.FullName.ToString
+                wkExceptionModule = Me.GetType.FullName
                 wkExceptionAction = "delete tblDayPlan"
-                wkSQLException = CType(exc, SqlCeException)
+                wkSQLException = exc
                 frmError.ShowDialog()
                 Return False
             End Try
@@ -342,9 +333,9 @@ Public Class int_pW_Data_Plan
             cmdSQL.ExecuteNonQuery()
 
         Catch exc As SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString
+            wkExceptionModule = Me.GetType.FullName
             wkExceptionAction = "update tblPlan"
-            wkSQLException = CType(exc, SqlCeException)
+            wkSQLException = exc
             frmError.ShowDialog()
         End Try
     End Function
@@ -368,9 +359,9 @@ Public Class int_pW_Data_Plan
             Loop
             dtr.Close()
         Catch exc As SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString
+            wkExceptionModule = Me.GetType.FullName
             wkExceptionAction = "select tblDayPlan for precheck"
-            wkSQLException = CType(exc, SqlCeException)
+            wkSQLException = exc
             frmError.ShowDialog()
         End Try
         Return blnExist
@@ -380,7 +371,6 @@ Public Class int_pW_Data_Plan
         ''
         '' Prüft ob Daten bereits im Plan vorhanden sind.
         ''
-        Dim blnExist As Boolean = False
         Try
             sSQL = "Select * from tblDayPlan where Convert(nvarchar(10), fldFrom, 20) = @Tag"
             cmdSQL = New SqlCeCommand(sSQL, DBaseHandling.conDatabase)
@@ -395,9 +385,9 @@ Public Class int_pW_Data_Plan
             Loop
             dtr.Close()
         Catch exc As SqlCeException
-            wkExceptionModule = Me.GetType.FullName.ToString
+            wkExceptionModule = Me.GetType.FullName
             wkExceptionAction = "select tblDayPlan spec. day"
-            wkSQLException = CType(exc, SqlCeException)
+            wkSQLException = exc
             frmError.ShowDialog()
         End Try
         Return Nothing
