@@ -10,7 +10,7 @@ Friend Class CeStatement
     ' Parameters whose values go into DateTime columns or are compared with them.
     Public ReadOnly DateParams As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
     ' Declared types of the select list (for expressions, which SQLite gives no type); Nothing for SELECT *.
-    Public Kinds As List(Of String)
+    Public Types As List(Of String)
     Public ChangesSchema As Boolean
 End Class
 
@@ -27,7 +27,7 @@ Friend Module CeDialect
             ' DELETE tbl WHERE ... (without FROM)
             If IsTok(t, 0, "DELETE") AndAlso Not IsTok(t, 1, "FROM") Then t.Insert(1, " FROM")
             Dim cols = con.Columns(TableOf(t))
-            If IsTok(t, 0, "SELECT") Then st.Kinds = SelectKinds(t, cols)
+            If IsTok(t, 0, "SELECT") Then st.Types = SelectTypes(t, cols)
             If IsTok(t, 0, "INSERT") Then InsertDates(t, cols, st)
             CompareDates(t, cols, st)
             Functions(t)
@@ -53,23 +53,23 @@ Friend Module CeDialect
         End While
     End Sub
 
-    Private Function SelectKinds(t As List(Of String), cols As List(Of String())) As List(Of String)
-        Dim kinds As New List(Of String)
+    Private Function SelectTypes(t As List(Of String), cols As List(Of String())) As List(Of String)
+        Dim types As New List(Of String)
         Dim f = FromIndex(t)
         For Each a In Args(t, 1, If(f < 0, t.Count, f))
             If Text(t, a(0), a(1)) = "*" Then Return Nothing
-            kinds.Add(KindOf(t, a(0), a(1), cols))
+            types.Add(ExpressionType(t, a(0), a(1), cols))
         Next
-        Return kinds
+        Return types
     End Function
 
     ' The declared type SQL Server Compact gives the expression t(a..b-1).
-    Private Function KindOf(t As List(Of String), a As Integer, b As Integer, cols As List(Of String())) As String
+    Private Function ExpressionType(t As List(Of String), a As Integer, b As Integer, cols As List(Of String())) As String
         If b - a = 1 Then Return DeclOf(cols, Tx(t, a))
         If IsTok(t, a + 1, "(") AndAlso CloseOf(t, a + 1) = b - 1 Then
             Select Case Tx(t, a).ToUpperInvariant()
                 Case "COUNT", "DATEPART" : Return "int"
-                Case "SUM", "MIN", "MAX" : Return KindOf(t, a + 2, b - 1, cols)
+                Case "SUM", "MIN", "MAX" : Return ExpressionType(t, a + 2, b - 1, cols)
                 Case "CONVERT"
                     Dim g = Args(t, a + 2, b - 1)(0)
                     Return Text(t, g(0), g(1))

@@ -55,7 +55,7 @@ Public Class SqlCeCommand
                 Using r = cmd.ExecuteReader()
                     For i = 0 To r.FieldCount - 1
                         Dim decl = r.GetDataTypeName(i)
-                        If decl = "" AndAlso st.Kinds IsNot Nothing AndAlso i < st.Kinds.Count Then decl = st.Kinds(i)
+                        If decl = "" AndAlso st.Types IsNot Nothing AndAlso i < st.Types.Count Then decl = st.Types(i)
                         res.Names.Add(r.GetName(i))
                         res.Types.Add(decl)
                     Next
