@@ -21,7 +21,7 @@ Public Class frm_Database
 
     Private Backup As Boolean = False
 
-    Private Sub frm_Info_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frm_Database_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         'Set form design
         Me.pnlHeader.BackColor = retBackColor
@@ -81,10 +81,9 @@ Public Class frm_Database
             .Add(StrTemp)
         End With
 
-        Dim ssc As String = ""
-        For Each ssc In FindStorageCards()
-            StrTemp = ssc
-            itemcbx.Add(StrTemp)
+        Dim strCard As String = ""
+        For Each strCard In FindStorageCards()
+            itemcbx.Add(strCard)
         Next
 
     End Sub
@@ -92,14 +91,14 @@ Public Class frm_Database
     Public Function FindStorageCards() As String()
         'Find possible accessible mediums
         'cf: http://msdn.microsoft.com/coding4fun/devices/smartdevice/article/1966409
-        Dim dre As New DirectoryInfo("\")
+        Dim dirRoot As New DirectoryInfo("\")
         Dim lstCards As New ArrayList
-        Dim fia As FileAttributes = FileAttributes.Directory Or FileAttributes.Temporary
+        Dim attrCard As FileAttributes = FileAttributes.Directory Or FileAttributes.Temporary
 
         ' Get the infos into an array
-        For Each fsi As FileSystemInfo In dre.GetFileSystemInfos()
+        For Each fsi As FileSystemInfo In dirRoot.GetFileSystemInfos()
             ' Verify that the filesystem is valid to be accessible
-            If Not (fsi.Attributes And fia) <> fia Then
+            If Not (fsi.Attributes And attrCard) <> attrCard Then
                 lstCards.Add(fsi.FullName)
             End If
         Next

@@ -13,7 +13,7 @@ Public Class frm_TimesheetNew
     Private currReminderSpan As System.TimeSpan
     Private dset As DataSet
     Private strSql As String
-    Private dtr As System.Data.SqlServerCe.SqlCeDataAdapter
+    Private daSelect As System.Data.SqlServerCe.SqlCeDataAdapter
 
     Private swtDuplicate As Boolean
     Private swtIndex As Integer
@@ -87,8 +87,7 @@ Public Class frm_TimesheetNew
         Dim iconStream As IO.Stream = _
            curAssembly.GetManifestResourceStream( _
            curAssembly.GetName.Name & "." & name & ".ico")
-        Dim retVal As New System.Drawing.Icon(iconStream)
-        Return retVal
+        Return New System.Drawing.Icon(iconStream)
     End Function
     Friend imgLst_Icons As System.Windows.Forms.ImageList
     ''' <summary>
@@ -335,7 +334,7 @@ Public Class frm_TimesheetNew
     ''' </summary>
     Private Sub dataInsert()
 
-        Dim dtr As System.Data.SqlServerCe.SqlCeDataAdapter
+        Dim daSelect As System.Data.SqlServerCe.SqlCeDataAdapter
         Dim iCounter As Integer
         Dim dsSql As String
         Dim dt As New DataTable
@@ -344,7 +343,7 @@ Public Class frm_TimesheetNew
 
         Dim posStdSatz As String
         Dim posNetto As String
-        Dim dtFrom, dtTo As String
+        Dim dtFrom As String
         Dim dtFromString As String
         ' The "s" format is "yyyy-MM-ddTHH:mm:ss", and its first 10 characters are the calendar
         ' day used for the day queries below.
@@ -372,9 +371,9 @@ Public Class frm_TimesheetNew
                     'check if there is already a current day
 
                     dsSql = "Select * from tblTimeSheet where Convert(nvarchar(10), fldFrom, 20) = @fromDay"
-                    dtr = New System.Data.SqlServerCe.SqlCeDataAdapter(dsSql, DBaseHandling.conDatabase)
-                    dtr.SelectCommand.Parameters.Add(New System.Data.SqlServerCe.SqlCeParameter("@fromDay", dtFromString))
-                    dtr.Fill(dt)
+                    daSelect = New System.Data.SqlServerCe.SqlCeDataAdapter(dsSql, DBaseHandling.conDatabase)
+                    daSelect.SelectCommand.Parameters.Add(New System.Data.SqlServerCe.SqlCeParameter("@fromDay", dtFromString))
+                    daSelect.Fill(dt)
                     For iCounter = 0 To dt.Rows.Count - 1
                         ' The four tests reject overlaps with entries that start on the same day:
                         ' the new span covers one, ends inside one, starts inside one, or lies
@@ -418,7 +417,7 @@ Public Class frm_TimesheetNew
                 Try
                     ' Any failure reading or converting the rate falls back to "0".
                     posStdSatz = CStr(CDec(dtlV_newTime.Items("fldStdSatz").Text))
-                    posStdSatz = frmMain.MakeDBMoney(CStr(dtlV_newTime.Items("fldStdSatz").Text))
+                    posStdSatz = frmMain.MakeDBMoney(dtlV_newTime.Items("fldStdSatz").Text)
                 Catch ex As Exception
                     posStdSatz = "0"
                 End Try
@@ -429,7 +428,7 @@ Public Class frm_TimesheetNew
                 Dim dblStdSatz As Double
                 dblStdSatz = CDbl(frm_Main.GetLocalMoney(posStdSatz, False))
                 posNetto = CStr(dblStdSatz * CDbl(lclDecimal))
-                posNetto = frmMain.MakeDBMoney(CStr(posNetto))
+                posNetto = frmMain.MakeDBMoney(posNetto)
                 '>>>>>>>>>>>>>>>>> insert new position timesheet
                 Try
                     sSQL = "INSERT INTO tblTimeSheet ("
@@ -466,9 +465,9 @@ Public Class frm_TimesheetNew
                     Try
                         'check if there is already a current day
                         dsSql = "Select * from tblDay where Convert(nvarchar(10), fldFrom, 20) = @fromDay"
-                        dtr = New System.Data.SqlServerCe.SqlCeDataAdapter(dsSql, DBaseHandling.conDatabase)
-                        dtr.SelectCommand.Parameters.Add(New System.Data.SqlServerCe.SqlCeParameter("@fromDay", dtFromString))
-                        dtr.Fill(dtDay)
+                        daSelect = New System.Data.SqlServerCe.SqlCeDataAdapter(dsSql, DBaseHandling.conDatabase)
+                        daSelect.SelectCommand.Parameters.Add(New System.Data.SqlServerCe.SqlCeParameter("@fromDay", dtFromString))
+                        daSelect.Fill(dtDay)
                         ' A tblDay row is inserted only for the first entry of a day. For later
                         ' entries the day row is passed to int_pW_Zeit.updateTag instead.
                         If dtDay.Rows.Count = 0 Then
@@ -568,7 +567,7 @@ Public Class frm_TimesheetNew
                 posStdSatz = frmMain.MakeDBMoney("0,00")
                 lclDecimal = CDec(frm_Main.GetLocalMoney(CStr(wkDiff.TotalHours), False))
                 posNetto = CStr(CDbl(frm_Main.GetLocalMoney(posStdSatz, False)) * CDbl(lclDecimal))
-                posNetto = frmMain.MakeDBMoney(CStr(posNetto))
+                posNetto = frmMain.MakeDBMoney(posNetto)
                 sSQL = "Update tblTimesheet set "
                 sSQL = sSQL & " fldFrom = @fldFrom"
                 sSQL = sSQL & ", fldTo = @fldTo"
@@ -621,8 +620,8 @@ Public Class frm_TimesheetNew
     Private Sub dtlV_newTime_ItemChanged(ByVal sender As Object, ByVal e As Resco.Controls.ItemEventArgs) Handles dtlV_newTime.ItemChanged
         ' A length of exactly 1 means the first character was just typed. Only that character is
         ' upper-cased.
-        If Me.dtlV_newTime.Items("description").Text.ToString.Length = 1 Then
-            Me.dtlV_newTime.Items("description").Text = Me.dtlV_newTime.Items("description").Text.ToString.ToUpper
+        If Me.dtlV_newTime.Items("description").Text.Length = 1 Then
+            Me.dtlV_newTime.Items("description").Text = Me.dtlV_newTime.Items("description").Text.ToUpper
         End If
     End Sub
 End Class
