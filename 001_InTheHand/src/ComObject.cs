@@ -70,7 +70,7 @@ namespace InTheHand
         protected int AddRef()
         {
             // IUnknown slot 1 (AddRef) is at byte offset 4.
-            return this.Invoke((int)0x4);
+            return this.Invoke(0x4);
         }
 
         /// <summary>
@@ -86,7 +86,7 @@ namespace InTheHand
                 // IUnknown slot 2 (Release) is at byte offset 2 * 4 = 8.
                 int hr = DispCallFunc(
                     pIUnknown,
-                    (int)2 * 4,
+                    2 * 4,
                     CALLCONV.CC_CDECL,
                     VarEnum.VT_I4,
                     0,
@@ -347,7 +347,7 @@ namespace InTheHand
             if (this.mPointer != IntPtr.Zero)
             {
                 // 0x8 is the Release slot, matching Release(IntPtr).
-                this.Invoke((int)0x8);
+                this.Invoke(0x8);
                 this.mPointer = IntPtr.Zero;
                 if (Disposed != null)
                     Disposed(this, new EventArgs());

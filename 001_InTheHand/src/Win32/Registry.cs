@@ -14,15 +14,15 @@ namespace InTheHand.Win32
         }
 
         public static readonly RegistryKey LocalMachine = new
-            RegistryKey((uint)0x80000002u, @"\HKEY_LOCAL_MACHINE", true, true);
+            RegistryKey(0x80000002u, @"\HKEY_LOCAL_MACHINE", true, true);
 
         public static readonly RegistryKey CurrentUser = new
-            RegistryKey((uint)0x80000001u, @"\HKEY_CURRENT_USER", true, true);
+            RegistryKey(0x80000001u, @"\HKEY_CURRENT_USER", true, true);
 
         public static readonly RegistryKey ClassesRoot = new
-            RegistryKey((uint)0x80000000u, @"\HKEY_CLASSES_ROOT", true, true);
+            RegistryKey(0x80000000u, @"\HKEY_CLASSES_ROOT", true, true);
 
         public static readonly RegistryKey Users = new
-            RegistryKey((uint)0x80000003u, @"\HKEY_USERS", true, true);
+            RegistryKey(0x80000003u, @"\HKEY_USERS", true, true);
     }
 }

@@ -86,15 +86,15 @@ namespace InTheHand.Runtime.InteropServices
         /// </summary>
         public IntPtr ToHLocal()
         {
-            IntPtr safe = ComMarshal.AllocHGlobal((int)24);
-            Marshal.WriteInt16(safe, (int)0, cDims);
-            Marshal.WriteInt16(safe, (int)2, fFeatures);
-            Marshal.WriteInt16(safe, (int)4, cbElements);
-            Marshal.WriteInt16(safe, (int)6, cLocks);
-            Marshal.WriteInt32(safe, (int)8, handle);
-            Marshal.WriteInt32(safe, (int)12, (int)pvData);
-            Marshal.WriteInt32(safe, (int)16, cElements);
-            Marshal.WriteInt32(safe, (int)20, lBound);
+            IntPtr safe = ComMarshal.AllocHGlobal(24);
+            Marshal.WriteInt16(safe, 0, cDims);
+            Marshal.WriteInt16(safe, 2, fFeatures);
+            Marshal.WriteInt16(safe, 4, cbElements);
+            Marshal.WriteInt16(safe, 6, cLocks);
+            Marshal.WriteInt32(safe, 8, handle);
+            Marshal.WriteInt32(safe, 12, pvData);
+            Marshal.WriteInt32(safe, 16, cElements);
+            Marshal.WriteInt32(safe, 20, lBound);
             return safe;
         }
 
