@@ -243,7 +243,7 @@ namespace InTheHand.Runtime.InteropServices
                     case VarEnum.VT_BSTR:
                         ptr = new IntPtr(Marshal.ReadInt32(pSrcNativeVariant, 8));
                         // A null BSTR pointer is read as an empty string instead of null.
-                        if (ptr == (IntPtr)0)
+                        if (ptr == IntPtr.Zero)
                             oVal = String.Empty;
                         else
                             oVal = ComMarshal.PtrToStringBSTR(ptr);
@@ -325,8 +325,8 @@ namespace InTheHand.Runtime.InteropServices
             if (ptr != IntPtr.Zero)
             {
                 // SysStringLen counts characters, not bytes, which is what PtrToStringUni expects.
-                long len = SysStringLen(ptr);
-                return Marshal.PtrToStringUni(ptr, (int)len);
+                int len = SysStringLen(ptr);
+                return Marshal.PtrToStringUni(ptr, len);
             }
             throw new ArgumentNullException("Pointer passed to PtrToStringBSTR is Null");
         }
