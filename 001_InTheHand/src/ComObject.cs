@@ -96,8 +96,7 @@ namespace InTheHand
                 // This checks DispCallFunc's own result, not the value Release returned.
                 ComMarshal.ThrowExceptionForHR(hr);
                 // Get the return value out of the array.
-                int retValue = BitConverter.ToInt32(returnValue, 8);
-                return retValue;
+                return BitConverter.ToInt32(returnValue, 8);
             }
             throw new ArgumentNullException();
         }
