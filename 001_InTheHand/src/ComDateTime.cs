@@ -35,11 +35,11 @@ namespace InTheHand
             // Reverses the MinValue sentinel written by ToOADate.
             if (d == 949998d)
                 return DateTime.MinValue;
-            System.DateTime date1 = new DateTime(1899, 12, 30);
+            System.DateTime date = new DateTime(1899, 12, 30);
             // Negative values go before 30 Dec 1899: their whole part counts the days back and their
             // fraction is the time of day. Values too large for DateTime make AddDays throw.
-            date1 = d < 0 ? date1.AddDays(Math.Truncate(d)).AddDays(-(d % 1)) : date1.AddDays(d);
-            return date1;
+            date = d < 0 ? date.AddDays(Math.Truncate(d)).AddDays(-(d % 1)) : date.AddDays(d);
+            return date;
         }
     }
 }
