@@ -38,22 +38,22 @@ namespace InTheHand.Example
         {
             CultureInfo.CurrentCulture = CultureInfo.InvariantCulture;
 
-            // L1: dates to and from OLE Automation dates
+            // Dates to and from OLE Automation dates
             DateTime date = new DateTime(2024, 5, 6, 18, 0, 0);
             double oa = ComDateTime.ToOADate(date);
             Console.WriteLine("L1 ComDateTime: {0:yyyy-MM-dd HH:mm} -> {1} -> {2:yyyy-MM-dd HH:mm}; MinValue -> {3} -> {4}",
                 date, oa, ComDateTime.FromOADate(oa), ComDateTime.ToOADate(DateTime.MinValue), ComDateTime.FromOADate(949998d) == DateTime.MinValue ? "MinValue" : "another date");
             Show("   0099-12-31 ->", () => ComDateTime.ToOADate(new DateTime(99, 12, 31)));
 
-            // L2: decimals to and from OLE currency
+            // Decimals to and from OLE currency
             long cy = ComDecimal.ToOACurrency(1234.5678m);
             Console.WriteLine("L2 ComDecimal: 1234.5678 -> {0} -> {1}", cy, ComDecimal.FromOACurrency(cy));
 
-            // L3: HRESULT to exception
+            // HRESULT to exception
             foreach (uint hr in new uint[] { 0x80004002, 0x80040154, 0x80004004, 0x80020005 })
                 Show(string.Format("L3 ThrowExceptionForHR(0x{0:X8}) ->", hr), () => { ComMarshal.ThrowExceptionForHR((int)hr); return "returned"; });
 
-            // L4: native memory and BSTRs
+            // Native memory and BSTRs
             IntPtr mem = ComMarshal.AllocHGlobal(8);
             Console.Write("L4 AllocHGlobal(8) at 0x{0:X8} holds {1};", mem.ToInt64(), Marshal.ReadInt64(mem));
             Marshal.WriteInt32(mem, 0, 0x1234);
@@ -73,11 +73,11 @@ namespace InTheHand.Example
             Console.WriteLine("   StringToBSTR(\"Grüße 😀\"): length prefix {0} bytes -> \"{1}\"", Marshal.ReadInt32(bstr, -4), ComMarshal.PtrToStringBSTR(bstr));
             ComMarshal.FreeBSTR(bstr);
 
-            // L6 (created first, so that L5 can wrap it): a native component
+            // A native component (created before the VARIANTs, so that they can wrap it)
             ValueObject obj = new ValueObject("CeStub.Value");
             obj.Disposed += delegate { Console.WriteLine("   Disposed raised"); };
 
-            // L5: VARIANTs
+            // VARIANTs
             IntPtr variant = ComMarshal.AllocHGlobal(16);
             foreach (object value in new object[] { (short)-2, 42, 3.25, 12.5m, true, date, "Grüße", DBNull.Value, (byte)200, ulong.MaxValue,
                 new CurrencyWrapper(1.2345m), new ErrorWrapper(unchecked((int)0x80070005)), new DispatchWrapper(obj), new UnknownWrapper(obj) })
@@ -105,7 +105,7 @@ namespace InTheHand.Example
             obj.Dispose();
             Show("   Value after Dispose ->", () => obj.Value);
 
-            // L7: the predefined registry root keys
+            // The predefined registry root keys
             foreach (RegistryKey key in new RegistryKey[] { Registry.ClassesRoot, Registry.CurrentUser, Registry.LocalMachine, Registry.Users })
                 Console.WriteLine("L7 Registry: {0} handle 0x{1:X8}", key.Name, key.Handle);
         }
