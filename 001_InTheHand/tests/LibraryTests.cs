@@ -14,7 +14,7 @@ namespace InTheHand.Tests
         static readonly Guid IID_IUnknown = new Guid("00000000-0000-0000-C000-000000000046");
 
         [Fact]
-        public void L1_DateConvertsToAndFromOleDate()
+        public void DateConvertsToAndFromOleDate()
         {
             DateTime date = new DateTime(2024, 5, 6, 18, 0, 0);
             Assert.Equal(45418.75, ComDateTime.ToOADate(date));
@@ -22,7 +22,7 @@ namespace InTheHand.Tests
         }
 
         [Fact]
-        public void L1_DateBefore1899KeepsItsTimeOfDayAsAPositiveFraction()
+        public void DateBefore1899KeepsItsTimeOfDayAsAPositiveFraction()
         {
             DateTime date = new DateTime(1776, 7, 4, 18, 0, 0);
             Assert.Equal(-45103.75, ComDateTime.ToOADate(date));
@@ -31,7 +31,7 @@ namespace InTheHand.Tests
         }
 
         [Fact]
-        public void L1_MinValueIsASentinelAndEarlierYearsOverflow()
+        public void MinValueIsASentinelAndEarlierYearsOverflow()
         {
             Assert.Equal(949998d, ComDateTime.ToOADate(DateTime.MinValue));
             Assert.Equal(DateTime.MinValue, ComDateTime.FromOADate(949998d));
@@ -39,21 +39,21 @@ namespace InTheHand.Tests
         }
 
         [Fact]
-        public void L2_DecimalConvertsToAndFromCurrency()
+        public void DecimalConvertsToAndFromCurrency()
         {
             Assert.Equal(12345678L, ComDecimal.ToOACurrency(1234.5678m));
             Assert.Equal(-1234.5678m, ComDecimal.FromOACurrency(-12345678L));
         }
 
         [Fact]
-        public void L3_HResultThrowsMappedException()
+        public void HResultThrowsMappedException()
         {
             var e = Assert.Throws<InvalidCastException>(() => ComMarshal.ThrowExceptionForHR(unchecked((int)0x80004002)));
             Assert.Equal(unchecked((int)0x80004002), ((ComException)e.InnerException).ErrorCode);
         }
 
         [Fact]
-        public void L3_ThreeCodesReturnAndUnmappedCodesThrowComException()
+        public void ThreeCodesReturnAndUnmappedCodesThrowComException()
         {
             foreach (uint hr in new uint[] { 0, 0x80004004, 0x80070006, 0x80070578 })
                 ComMarshal.ThrowExceptionForHR((int)hr);
@@ -62,14 +62,14 @@ namespace InTheHand.Tests
         }
 
         [Fact]
-        public void L3_ErrorCodeIsReadThroughTheBaseException()
+        public void ErrorCodeIsReadThroughTheBaseException()
         {
             System.Runtime.InteropServices.ExternalException e = new ComException("Error", unchecked((int)0x80020005));
             Assert.Equal(unchecked((int)0x80020005), e.ErrorCode);
         }
 
         [Fact]
-        public void L4_NativeMemoryIsAllocatedResizedAndRead()
+        public void NativeMemoryIsAllocatedResizedAndRead()
         {
             IntPtr mem = ComMarshal.AllocHGlobal(8);
             Assert.Equal(0L, Marshal.ReadInt64(mem));
@@ -92,7 +92,7 @@ namespace InTheHand.Tests
         }
 
         [Fact]
-        public void L4_ABlockThatCannotGrowThrowsAndStays()
+        public void ABlockThatCannotGrowThrowsAndStays()
         {
             IntPtr mem = ComMarshal.AllocHGlobal(8);
             Marshal.WriteInt32(mem, 0, 0x1234);
@@ -102,7 +102,7 @@ namespace InTheHand.Tests
         }
 
         [Fact]
-        public void L4_NonAsciiBstrRoundTrips()
+        public void NonAsciiBstrRoundTrips()
         {
             IntPtr bstr = ComMarshal.StringToBSTR("Grüße 😀");
             Assert.Equal(16, Marshal.ReadInt32(bstr, -4));
@@ -111,7 +111,7 @@ namespace InTheHand.Tests
         }
 
         [Fact]
-        public void L5_VariantIsWrittenAndRead()
+        public void VariantIsWrittenAndRead()
         {
             IntPtr variant = ComMarshal.AllocHGlobal(16);
             ComMarshal.GetNativeVariantForObject(3.25, variant);
@@ -121,7 +121,7 @@ namespace InTheHand.Tests
         }
 
         [Fact]
-        public void L5_EachTypeFamilyRoundTrips()
+        public void EachTypeFamilyRoundTrips()
         {
             IntPtr variant = ComMarshal.AllocHGlobal(16);
             Assert.Null(ComMarshal.GetObjectForNativeVariant(variant));
@@ -151,7 +151,7 @@ namespace InTheHand.Tests
         }
 
         [Fact]
-        public void L5_DecimalIsLaidOutInsideTheVariant()
+        public void DecimalIsLaidOutInsideTheVariant()
         {
             IntPtr variant = ComMarshal.AllocHGlobal(16);
             ComMarshal.GetNativeVariantForObject(-1.25m, variant);
@@ -165,7 +165,7 @@ namespace InTheHand.Tests
         }
 
         [Fact]
-        public void L5_BooleanIsASixteenBitVariantBool()
+        public void BooleanIsASixteenBitVariantBool()
         {
             IntPtr variant = ComMarshal.AllocHGlobal(16);
             ComMarshal.GetNativeVariantForObject(true, variant);
@@ -178,7 +178,7 @@ namespace InTheHand.Tests
         }
 
         [Fact]
-        public void L5_UnsupportedTypeIsRefusedBothWays()
+        public void UnsupportedTypeIsRefusedBothWays()
         {
             IntPtr variant = ComMarshal.AllocHGlobal(16);
             Assert.Throws<InvalidOleVariantTypeException>(() => ComMarshal.GetNativeVariantForObject('x', variant));
@@ -188,7 +188,7 @@ namespace InTheHand.Tests
         }
 
         [Fact]
-        public void L5_SafeArrayIsReadBackFromItsNativeHeader()
+        public void SafeArrayIsReadBackFromItsNativeHeader()
         {
             Type type = typeof(ComMarshal).Assembly.GetType("InTheHand.Runtime.InteropServices.SafeArray");
             IDisposable written = (IDisposable)Activator.CreateInstance(type);
@@ -201,7 +201,7 @@ namespace InTheHand.Tests
         }
 
         [Fact]
-        public void L6_ComponentIsCreatedCalledAndDisposed()
+        public void ComponentIsCreatedCalledAndDisposed()
         {
             ValueObject obj = new ValueObject("CeStub.Value");
             obj.Value = 42;
@@ -224,7 +224,7 @@ namespace InTheHand.Tests
         }
 
         [Fact]
-        public void L6_UnknownClassAndMissingInterfaceThrow()
+        public void UnknownClassAndMissingInterfaceThrow()
         {
             var e = Assert.Throws<TypeLoadException>(() => new ValueObject("No.Such.Class"));
             Assert.Equal(unchecked((int)0x800401F3), ((ComException)e.InnerException).ErrorCode);
@@ -233,7 +233,7 @@ namespace InTheHand.Tests
         }
 
         [Fact]
-        public void L7_RootKeysCarryTheirHandlesAndNames()
+        public void RootKeysCarryTheirHandlesAndNames()
         {
             Assert.Equal(0x80000000u, Registry.ClassesRoot.Handle);
             Assert.Equal(0x80000001u, Registry.CurrentUser.Handle);
