@@ -41,21 +41,21 @@ namespace InTheHand.Example
             // Dates to and from OLE Automation dates
             DateTime date = new DateTime(2024, 5, 6, 18, 0, 0);
             double oa = ComDateTime.ToOADate(date);
-            Console.WriteLine("L1 ComDateTime: {0:yyyy-MM-dd HH:mm} -> {1} -> {2:yyyy-MM-dd HH:mm}; MinValue -> {3} -> {4}",
+            Console.WriteLine("ComDateTime: {0:yyyy-MM-dd HH:mm} -> {1} -> {2:yyyy-MM-dd HH:mm}; MinValue -> {3} -> {4}",
                 date, oa, ComDateTime.FromOADate(oa), ComDateTime.ToOADate(DateTime.MinValue), ComDateTime.FromOADate(949998d) == DateTime.MinValue ? "MinValue" : "another date");
             Show("   0099-12-31 ->", () => ComDateTime.ToOADate(new DateTime(99, 12, 31)));
 
             // Decimals to and from OLE currency
             long cy = ComDecimal.ToOACurrency(1234.5678m);
-            Console.WriteLine("L2 ComDecimal: 1234.5678 -> {0} -> {1}", cy, ComDecimal.FromOACurrency(cy));
+            Console.WriteLine("ComDecimal: 1234.5678 -> {0} -> {1}", cy, ComDecimal.FromOACurrency(cy));
 
             // HRESULT to exception
             foreach (uint hr in new uint[] { 0x80004002, 0x80040154, 0x80004004, 0x80020005 })
-                Show(string.Format("L3 ThrowExceptionForHR(0x{0:X8}) ->", hr), () => { ComMarshal.ThrowExceptionForHR((int)hr); return "returned"; });
+                Show(string.Format("ThrowExceptionForHR(0x{0:X8}) ->", hr), () => { ComMarshal.ThrowExceptionForHR((int)hr); return "returned"; });
 
             // Native memory and BSTRs
             IntPtr mem = ComMarshal.AllocHGlobal(8);
-            Console.Write("L4 AllocHGlobal(8) at 0x{0:X8} holds {1};", mem.ToInt64(), Marshal.ReadInt64(mem));
+            Console.Write("AllocHGlobal(8) at 0x{0:X8} holds {1};", mem.ToInt64(), Marshal.ReadInt64(mem));
             Marshal.WriteInt32(mem, 0, 0x1234);
             mem = ComMarshal.ReAllocHGlobal(mem, 64);
             IntPtr task = ComMarshal.AllocCoTaskMem(16);
@@ -84,15 +84,15 @@ namespace InTheHand.Example
             {
                 ComMarshal.GetNativeVariantForObject(value, variant);
                 object back = ComMarshal.GetObjectForNativeVariant(variant);
-                Console.WriteLine("L5 variant {0} {1} -> {2} -> {3} {4}", value.GetType().Name, Text(value),
+                Console.WriteLine("variant {0} {1} -> {2} -> {3} {4}", value.GetType().Name, Text(value),
                     (VarEnum)Marshal.ReadInt16(variant), back.GetType().Name, Text(back));
                 if (value is string)
                     ComMarshal.FreeBSTR(ComMarshal.ReadIntPtr(variant, 8));
             }
-            Show("L5 variant Guid ->", () => { ComMarshal.GetNativeVariantForObject(Guid.Empty, variant); return "written"; });
+            Show("variant Guid ->", () => { ComMarshal.GetNativeVariantForObject(Guid.Empty, variant); return "written"; });
             ComMarshal.FreeHGlobal(variant);
 
-            Console.WriteLine("L6 ComObject \"CeStub.Value\": CLSID {0}, pointer 0x{1:X8}", obj.Clsid, obj.Pointer.ToInt64());
+            Console.WriteLine("ComObject \"CeStub.Value\": CLSID {0}, pointer 0x{1:X8}", obj.Clsid, obj.Pointer.ToInt64());
             obj.Value = 42;
             Console.WriteLine("   Value = 42 -> Value {0}; AddRef -> {1}", obj.Value, obj.AddReference());
             IntPtr unknown = obj.Query(IID_IUnknown);
@@ -107,7 +107,7 @@ namespace InTheHand.Example
 
             // The predefined registry root keys
             foreach (RegistryKey key in new RegistryKey[] { Registry.ClassesRoot, Registry.CurrentUser, Registry.LocalMachine, Registry.Users })
-                Console.WriteLine("L7 Registry: {0} handle 0x{1:X8}", key.Name, key.Handle);
+                Console.WriteLine("Registry: {0} handle 0x{1:X8}", key.Name, key.Handle);
         }
 
         static string Text(object value)
