@@ -129,7 +129,7 @@ Public Class frm_Export
             dtlvExport.Items("fldDatum").Text = Format(choosenDate, "yyyy-MM")
             Me.cmdExport.Visible = True
 
-            If frmMain.swtNoInvoiceData = False Then
+            If frmMain.swtInvoiceData = False Then
                 dtlvExport.Items("fldDatum").Text = ""
                 Me.cmdExport.Visible = False
             End If
@@ -138,7 +138,7 @@ Public Class frm_Export
             Me.cmdExport.Visible = False
         End If
         ' Reset after every pick so the flag's value never carries over to the next selection.
-        frmMain.swtNoInvoiceData = False
+        frmMain.swtInvoiceData = False
 
         ' The mode is zeiterfassung again when this handler returns, whatever the dialog did.
         swtCoreSystem = coreSystemType.zeiterfassung

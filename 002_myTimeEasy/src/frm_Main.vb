@@ -28,7 +28,7 @@ Public Class frm_Main
     Private wkAutoID As Integer
     Private wkSelected As Integer
     Private swtSpesenPosition As Boolean
-    Public swtNoInvoiceData As Boolean
+    Public swtInvoiceData As Boolean
 
     Private Sub init2()
     End Sub

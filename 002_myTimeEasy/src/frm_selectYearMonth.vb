@@ -15,7 +15,7 @@ Public Class frm_selectYearMonth
         InitializeComponent()
     End Sub
 
-    Private Sub frm_selectYear_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frm_selectYearMonth_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         toolBar_Control.Visible = True
         toolBar_Control.Enabled = True
@@ -65,16 +65,14 @@ Public Class frm_selectYearMonth
     Private Sub prepareYear()
         Dim adbCmd As SqlCeCommand
         Dim adbReader As SqlCeDataReader
-        Dim idxRows, idxGroup, selectRows As Integer
+        Dim idxRows As Integer
         Dim wkMonth As String
         Dim wkRow As Row
 
         idxRows = 0
-        idxGroup = 0
         ' Clearing first stops a reload from duplicating months.
         advL_Year.DataRows.Clear()
 
-        selectRows = 0
         ' Only these two core system types fill the list. Any other type leaves it empty.
         Select Case swtCoreSystem
 
@@ -92,7 +90,7 @@ Public Class frm_selectYearMonth
                         wkRow = New Row(0, 1, 1)
                         ' Appending -01 turns yyyy-mm into a full yyyy-mm-dd date that CDate can
                         ' parse.
-                        wkMonth = CType(adbReader(1) & "-01", String)
+                        wkMonth = adbReader(1) & "-01"
                         ' This text is the value handed back through choosenDate when a row is
                         ' tapped. The month name follows the current culture.
                         wkRow(0) = Format(CDate(wkMonth), "yyyy-MMMM")
@@ -100,7 +98,6 @@ Public Class frm_selectYearMonth
                         ' newest-first order.
                         advL_Year.DataRows.Insert(idxRows, wkRow)
                         idxRows = idxRows + 1
-                        selectRows = selectRows + 1
                     End While
 
                 Catch ex As Exception
@@ -115,11 +112,10 @@ Public Class frm_selectYearMonth
 
                     While adbReader.Read()
                         wkRow = New Row(0, 1, 1)
-                        wkMonth = CType(adbReader(1) & "-01", String)
+                        wkMonth = adbReader(1) & "-01"
                         wkRow(0) = Format(CDate(wkMonth), "yyyy-MMMM")
                         advL_Year.DataRows.Insert(idxRows, wkRow)
                         idxRows = idxRows + 1
-                        selectRows = selectRows + 1
                     End While
 
                 Catch ex As Exception
@@ -158,7 +154,7 @@ Public Class frm_selectYearMonth
         toolBar_Control.Dock = DockStyle.Bottom
         toolBar_Control.BringToFront()
     End Sub
-    Private Sub ToolBar1_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles toolBar_Control.ButtonClick
+    Private Sub toolBar_Control_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles toolBar_Control.ButtonClick
         Select Case activePanel
 
             Case "pnlSelect"
@@ -214,7 +210,7 @@ Public Class frm_selectYearMonth
         idxYear = e.RowIndex
         ' The formatted yyyy-MMMM text is passed on, not a date value.
         choosenDate = e.DataRow(0)
-        frmMain.swtNoInvoiceData = True
+        frmMain.swtInvoiceData = True
         Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
