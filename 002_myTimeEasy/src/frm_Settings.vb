@@ -160,12 +160,12 @@ Public Class frm_Settings
         Dim sqlCmd As SqlCeCommand
         Dim strCmd As String
 
-        Dim wkWochentag As Integer = 0
+        Dim wkSamstag As Integer = 0
         Dim wkSound As Integer
         Dim wkSonntag As Integer = 0
         wkSound = 0
 
-        If dtlvSettingsEdit.Items.Item("fldSamstag").Value = True Then wkWochentag = 1
+        If dtlvSettingsEdit.Items.Item("fldSamstag").Value = True Then wkSamstag = 1
         If dtlvSettingsEdit.Items.Item("fldSonntag").Value = True Then wkSonntag = 1
         If dtlvSettingsEdit.Items.Item("fldSound").Value = True Then wkSound = 1
 
@@ -175,7 +175,7 @@ Public Class frm_Settings
             ' Tax and invoice are reset to zero on every save.
             strCmd += ", fldTax = '" & frmMain.MakeDBMoney("0,00") & "'"
             ' Flags are stored as the strings "0" or "1".
-            strCmd += ", fldSaturday = '" & CStr(wkWochentag) & "'"
+            strCmd += ", fldSaturday = '" & CStr(wkSamstag) & "'"
             strCmd += ", fldSunday = '" & CStr(wkSonntag) & "'"
             strCmd += ", fldBreak = @break"
             strCmd += ", fldSound = '" & CStr(wkSound) & "'"

@@ -16,7 +16,7 @@ Public Class frm_errorDisplay
         ' Cleared first so loading again does not add the rows twice.
         advL_Error.DataRows.Clear()
 
-        Dim wkRow As New Resco.Controls.Row(0, 0, 0)
+        Dim wkRow As Resco.Controls.Row
         Dim intcount As Integer
 
         ' Eleven fixed rows, one per case. wkSQLException must be set before load; rows 7 to 10
@@ -40,7 +40,7 @@ Public Class frm_errorDisplay
 
                 Case 3
                     wkRow(0) = "Message"
-                    wkRow(1) = wkSQLException.Message.ToString
+                    wkRow(1) = wkSQLException.Message
 
                 Case 4
                     wkRow(0) = "natError"

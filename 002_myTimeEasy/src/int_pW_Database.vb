@@ -62,12 +62,7 @@ Public Class int_pW_Database
     ''' </summary>
     Public ReadOnly Property NewGUID()
         Get
-            Dim g As GuidEx
-            Dim guidString As Object
-
-            guidString = GuidEx.NewGuid.ToString()
-
-            Return guidString
+            Return GuidEx.NewGuid.ToString()
         End Get
     End Property
 
