@@ -1,7 +1,7 @@
 Imports System.Data.SqlServerCe
 Imports System.Reflection
 
-''' <summary>J10 customers and work types (Data menu), J11 statistics (Extras menu).</summary>
+''' <summary>Customers and work types (Data menu), statistics (Extras menu).</summary>
 Public Class CategoryStatsTests
 
     ''' <summary>Opens row menuRow of the Data menu (0 customers, 1 work types) and answers the list.</summary>

@@ -1,7 +1,7 @@
 Imports System.Data.SqlServerCe
 
 ''' <summary>
-''' J6 duplicate an entry, J7 delete an entry or a day, J8 duplicate a day and the standard day.
+''' Duplicate an entry, delete an entry or a day, duplicate a day and the standard day.
 ''' After StartFresh the list shows day 2 (row 0), day 1 opened (row 1) and its entries 08:00-12:00
 ''' (row 2) and 12:00-17:00 (row 3); day 2 has one entry 07:00-19:00.
 ''' </summary>

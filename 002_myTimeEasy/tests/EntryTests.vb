@@ -1,6 +1,6 @@
 Imports System.Data.SqlServerCe
 
-''' <summary>J4 record a new entry, J5 edit an entry, and the trial limit on saving.</summary>
+''' <summary>Record a new entry, edit an entry, and the trial limit on saving.</summary>
 Public Class EntryTests
 
     Private Shared failed As Exception

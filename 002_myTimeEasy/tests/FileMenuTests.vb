@@ -1,7 +1,7 @@
 Imports System.Data.SqlServerCe
 Imports Resco.Controls
 
-''' <summary>J12-J14: the File menu's export, backup/restore/compact and settings.</summary>
+''' <summary>The File menu's export, backup/restore/compact and settings.</summary>
 Public Class FileMenuTests
 
     ''' <summary>
@@ -88,7 +88,7 @@ Public Class FileMenuTests
                  Start(True)
                  Dim month As New Date(Date.Today.Year, Date.Today.Month, 1)
                  Execute("update tblTimeSheet set fldText = @p0", "R&D <review>")
-                 Dim xml = XDocument.Parse(ExportMonth(IO.Path.Combine(IO.Path.GetTempPath(), "myTimeEasy-j12"), "XML"))
+                 Dim xml = XDocument.Parse(ExportMonth(IO.Path.Combine(IO.Path.GetTempPath(), "myTimeEasy-export"), "XML"))
                  Assert.All(xml.Descendants("Description"), Sub(d) Assert.Equal("R&D <review>", d.Value))
 
                  ' the month's entries by customer and time, and each customer's day totals
@@ -121,7 +121,7 @@ Public Class FileMenuTests
 
                  ' days without entries leave the report empty, and it is still written
                  Execute("delete from tblTimeSheet")
-                 Assert.Empty(XDocument.Parse(ExportMonth(IO.Path.Combine(IO.Path.GetTempPath(), "myTimeEasy-j12"), "XML")).Root.Elements())
+                 Assert.Empty(XDocument.Parse(ExportMonth(IO.Path.Combine(IO.Path.GetTempPath(), "myTimeEasy-export"), "XML")).Root.Elements())
              End Sub)
     End Sub
 
@@ -141,7 +141,7 @@ Public Class FileMenuTests
                  Execute(insert, Format(day2.AddHours(19), "s"), Format(day2.AddHours(21), "s"), "01:45", work, "evening ""late""", customer)
                  Execute(insert, Format(month.AddDays(-3).AddHours(8), "s"), Format(month.AddDays(-3).AddHours(9), "s"), "01:00", work, "last month", customer)
 
-                 Dim lines = ExportMonth(IO.Path.Combine(IO.Path.GetTempPath(), "myTimeEasy-j12csv"), "CSV").Split(New String() {vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
+                 Dim lines = ExportMonth(IO.Path.Combine(IO.Path.GetTempPath(), "myTimeEasy-exportcsv"), "CSV").Split(New String() {vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
                  Assert.Equal("""Customer"";""Date"";""From"";""To"";""Break"";""Time"";""HourlyWage"";""Project"";""Work"";""Contract"";""Description""", lines(0))
                  ' per customer and day a total row, then its entries: 3 days, 4 entries
                  Assert.Equal(8, lines.Length)
@@ -211,7 +211,7 @@ Public Class FileMenuTests
     Public Sub DatabaseIsBackedUpToAFileAndCompacted()
         OnUi(Sub()
                  Start(True)
-                 Dim backup As String = IO.Path.Combine(AppPath(), "myTeasy_j13.sdf")
+                 Dim backup As String = IO.Path.Combine(AppPath(), "myTeasy_backup.sdf")
                  IO.File.Delete(backup)
                  Dim done As String = int_pW_LanguageText.getMessage("msgDBDone")
 
@@ -226,7 +226,7 @@ Public Class FileMenuTests
                                  name.Text = "myTeasy 12/2026"
                                  Assert.Contains(int_pW_LanguageText.getMessage("msgErr_MakeBackup"), PressOk(f))
                                  Assert.Equal(3, CInt(StartTests.Scalar("select count(*) from tblTimeSheet")))
-                                 name.Text = "myTeasy_j13"
+                                 name.Text = "myTeasy_backup"
                                  Assert.Contains(done, PressOk(f))
                              End Sub)
                  Assert.True(IO.File.Exists(backup))
@@ -247,10 +247,10 @@ Public Class FileMenuTests
     Public Sub RestoreReplacesTheDataWithTheBackupAndReloadsSettingsAndList()
         OnUi(Sub()
                  Start(True)
-                 Dim backup As String = IO.Path.Combine(AppPath(), "myTeasy_j13r.sdf")
+                 Dim backup As String = IO.Path.Combine(AppPath(), "myTeasy_restore.sdf")
                  IO.File.Delete(backup)
                  Database(0, Sub(f)
-                                 f.detView.Items("txtFileName").Text = "myTeasy_j13r"
+                                 f.detView.Items("txtFileName").Text = "myTeasy_restore"
                                  PressOk(f)
                              End Sub)
 
@@ -263,11 +263,11 @@ Public Class FileMenuTests
                  Assert.Equal("01:00", actBreak)
 
                  Database(1, Sub(f)
-                                 Assert.Contains("myTeasy_j13r.sdf", CType(f.detView.Items("cbxFiles"), ItemComboBox).StringData)
+                                 Assert.Contains("myTeasy_restore.sdf", CType(f.detView.Items("cbxFiles"), ItemComboBox).StringData)
                                  ' a listed backup that is gone by then is refused, and the data stays usable
                                  IO.File.Copy(backup, backup & ".away", True)
                                  IO.File.Delete(backup)
-                                 f.detView.Items("cbxFiles").Text = "myTeasy_j13r.sdf"
+                                 f.detView.Items("cbxFiles").Text = "myTeasy_restore.sdf"
                                  Assert.Contains(int_pW_LanguageText.getMessage("msgErr_RestoreBackup"), PressOk(f))
                                  Assert.Equal(1, CInt(StartTests.Scalar("select count(*) from tblDay")))
                                  IO.File.Move(backup & ".away", backup)

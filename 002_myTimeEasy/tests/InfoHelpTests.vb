@@ -1,6 +1,6 @@
 Imports System.Data.SqlServerCe
 
-''' <summary>J15-J18: colours, help and first steps, info and registration, the error display.</summary>
+''' <summary>Colours, help and first steps, info and registration, the error display.</summary>
 Public Class InfoHelpTests
 
     ''' <summary>The texts of the rows the help screen lists.</summary>

@@ -1,7 +1,7 @@
 Imports System.Data.SqlServerCe
 Imports System.Reflection
 
-''' <summary>J2 browse months and views, J3 a day's entries, J9 plan/actual, J19 quit; with the
+''' <summary>Browse months and views, a day's entries, plan/actual, quit; with the
 ''' footer totals and the plan differences they show.</summary>
 Public Class MainScreenTests
 

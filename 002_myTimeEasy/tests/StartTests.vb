@@ -1,6 +1,6 @@
 Imports System.Data.SqlServerCe
 
-''' <summary>J1: the start creates or opens the database and shows the month.</summary>
+''' <summary>The start creates or opens the database and shows the month.</summary>
 Public Class StartTests
 
     Friend Shared Function Scalar(ByVal sql As String) As Object
