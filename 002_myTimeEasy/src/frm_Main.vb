@@ -881,13 +881,13 @@ Public Class frm_Main
     ' Monat Vor und Zurueck Sprung
     Private Sub cmdAdvL_MonthUp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAdvL_MonthUp.Click
         Dim wkDate As Date
-        Dim wkInt As Double
+        Dim wkDays As Double
         wkDate = actDate
-        wkInt = wkDate.Day
-        ' Step back to the 1st: day 17 gives wkInt 1 - 17 = -16, and AddDays(-16) lands on day 1.
-        If wkInt > 1 Then
-            wkInt = (wkInt * -1) + 1
-            wkDate = wkDate.AddDays(wkInt)
+        wkDays = wkDate.Day
+        ' Step back to the 1st: day 17 gives wkDays 1 - 17 = -16, and AddDays(-16) lands on day 1.
+        If wkDays > 1 Then
+            wkDays = (wkDays * -1) + 1
+            wkDate = wkDate.AddDays(wkDays)
         End If
         ' Joining the date with a midnight time and assigning it back to a Date drops any time of
         ' day.
@@ -903,12 +903,12 @@ Public Class frm_Main
     End Sub
     Private Sub cmdAdvL_MonthDown_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAdvL_MonthDown.Click
         Dim wkDate As Date
-        Dim wkInt As Double
+        Dim wkDays As Double
         wkDate = actDate
-        wkInt = wkDate.Day
-        If wkInt > 1 Then
-            wkInt = (wkInt * -1) + 1
-            wkDate = wkDate.AddDays(wkInt)
+        wkDays = wkDate.Day
+        If wkDays > 1 Then
+            wkDays = (wkDays * -1) + 1
+            wkDate = wkDate.AddDays(wkDays)
         End If
         wkDate = wkDate.Date & " 00:00:00"
         ' The range is the previous month, ending before the 1st of the shown month.
@@ -1004,7 +1004,7 @@ Public Class frm_Main
     End Sub
     Private Sub cmdZeit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdZeit.Click
         Dim wkDate As Date
-        Dim wkInt As Double
+        Dim wkDays As Double
         swtCoreSystem = coreSystemType.zeiterfassung
         Me.cmdDuplicate_Header.Image = imgList_advList16.Images(6)
         Me.cmdDuplicate_Header.Visible = True
@@ -1016,10 +1016,10 @@ Public Class frm_Main
         Me.cmdDuplicate_Header.Visible = True
         Me.advL_timeSheet.BringToFront()
         wkDate = actDate
-        wkInt = wkDate.Day
-        If wkInt > 1 Then
-            wkInt = (wkInt * -1) + 1
-            wkDate = wkDate.AddDays(wkInt)
+        wkDays = wkDate.Day
+        If wkDays > 1 Then
+            wkDays = (wkDays * -1) + 1
+            wkDate = wkDate.AddDays(wkDays)
         End If
         wkFrom = wkDate.Date & " 00:00:00"
         wkTo = wkFrom.AddMonths(1)
