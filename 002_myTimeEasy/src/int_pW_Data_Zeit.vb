@@ -368,10 +368,10 @@ Public Class int_pW_Data_Zeit
         wkDate = Date.Parse(wkDate.Year & "-" & wkDate.Month & "-" & wkDate.Day)
 
         Dim wkTimeDiff As TimeSpan
-        Dim wkBetrag As Decimal
-        Dim wkNetto As String = "0"
+        Dim wkHours As Decimal
         Dim wkBrutto As String = "0"
-        Dim wkMwSt As String
+        Dim wkMwSt As String = "0"
+        Dim wkBetrag As String
         Dim wkInvNetto As String
         Dim wkZeitDiff As String
         Dim daten As DataRow
@@ -417,7 +417,7 @@ Public Class int_pW_Data_Zeit
                         ' The amount is rate times hours. For 7:30 at a rate of 80 this gives 7.5
                         ' h and 600, and afterwards column 4 holds the amount and column 3 the
                         ' hours as a decimal number.
-                        wkMwSt = CDbl(frm_Main.GetLocalMoney(daten(4), False)) * _
+                        wkBetrag = CDbl(frm_Main.GetLocalMoney(daten(4), False)) * _
                             CDbl(frm_Main.GetLocalMoney(wkTimeDiff.TotalHours.ToString, False))
 
                         daten(4) = CDbl(frm_Main.GetLocalMoney(daten(4), False)) * _
@@ -429,33 +429,30 @@ Public Class int_pW_Data_Zeit
                     Else
                         daten(3) = (frm_Main.GetLocalMoney(wkTimeDiff.TotalHours.ToString, False))
                         daten(4) = frmMain.MakeDBMoney("0")
-                        wkMwSt = "0"
+                        wkBetrag = "0"
                         daten(3) = frmMain.MakeDBMoney(daten(3))
                     End If
 
-                    wkBetrag = wkTimeDiff.TotalHours
-                    ' By position, checkInvoiceData writes fldBetrag into wkInvNetto, fldBrutto
-                    ' into wkNetto and fldTimeDiff into wkZeitDiff. True means this group already
-                    ' has a row.
-                    If checkInvoiceData(wkDate, daten, wkInvNetto, wkNetto, wkZeitDiff) = True Then
+                    wkHours = wkTimeDiff.TotalHours
+                    ' checkInvoiceData writes fldBetrag into wkInvNetto, fldBrutto into wkBrutto
+                    ' and fldTimeDiff into wkZeitDiff. True means this group already has a row.
+                    If checkInvoiceData(wkDate, daten, wkInvNetto, wkBrutto, wkZeitDiff) = True Then
                         ' Adds this entry's hours to the hours stored so far. A stored 3.5 plus an
                         ' entry of 2:15 gives 5.75.
-                        wkBetrag = Decimal.Parse(frm_Main.GetLocalMoney(wkZeitDiff, False)) + wkTimeDiff.TotalHours
-                        daten(3) = frmMain.MakeDBMoney(wkBetrag)
+                        wkHours = Decimal.Parse(frm_Main.GetLocalMoney(wkZeitDiff, False)) + wkTimeDiff.TotalHours
+                        daten(3) = frmMain.MakeDBMoney(wkHours)
+                        wkMwSt = 0
                         wkBrutto = 0
-                        wkNetto = 0
                         ' The group's stored amount (wkInvNetto) plus this entry's rate times
                         ' hours. A stored 600.00 plus 2:15 at 80 gives 780.
-                        wkMwSt = frmMain.MakeDBMoney(CDec(frm_Main.GetLocalMoney(wkInvNetto, False)) + CDec(wkMwSt))
-                        Call updateInvoiceData(wkDate, daten, wkBrutto, wkNetto, wkMwSt)
+                        wkBetrag = frmMain.MakeDBMoney(CDec(frm_Main.GetLocalMoney(wkInvNetto, False)) + CDec(wkBetrag))
+                        Call updateInvoiceData(wkDate, daten, wkMwSt, wkBrutto, wkBetrag)
                     Else
-                        wkBrutto = frmMain.MakeDBMoney(wkBrutto)
-                        wkNetto = frmMain.MakeDBMoney(wkNetto)
-                        If wkMwSt = Nothing Then wkMwSt = "0"
                         wkMwSt = frmMain.MakeDBMoney(wkMwSt)
-                        ' By position, wkBrutto goes to fldMwSt, wkNetto goes to fldBrutto, and
-                        ' wkMwSt (rate times hours) goes to fldBetrag.
-                        Call insertInvoiceData(wkDate, daten, wkBrutto, wkNetto, wkMwSt)
+                        wkBrutto = frmMain.MakeDBMoney(wkBrutto)
+                        If wkBetrag = Nothing Then wkBetrag = "0"
+                        wkBetrag = frmMain.MakeDBMoney(wkBetrag)
+                        Call insertInvoiceData(wkDate, daten, wkMwSt, wkBrutto, wkBetrag)
                     End If
                 End If
             Next
