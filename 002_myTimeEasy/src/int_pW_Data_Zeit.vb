@@ -20,7 +20,6 @@ Public Class int_pW_Data_Zeit
     Dim cmdSQL As SqlCeCommand
     Dim dtr As SqlCeDataReader
     Dim frmError As New frm_errorDisplay
-    Dim frmTime As frm_TimesheetNew
     Dim int_pW_Plan As New int_pW_Data_Plan
     Dim wkTotal As TimeSpan
     Dim wkDiff As TimeSpan
@@ -182,7 +181,6 @@ Public Class int_pW_Data_Zeit
     ''' unchanged. A database error also returns wkDate unchanged.
     ''' </summary>
     Public Function checkLastDay(ByVal wkDate As Date) As Date
-        Dim anzRec As Integer = 0
         Dim newDate As Date
         Try
             ' Seven characters (yyyy-MM) compare the whole month of wkDate.
@@ -225,7 +223,6 @@ Public Class int_pW_Data_Zeit
             cmdSQL = New SqlCeCommand(sSQL, DBaseHandling.conDatabase)
             wkNettoGes = cmdSQL.ExecuteScalar.ToString
         Catch ex As Exception
-            wkNettoGes = "0"
             Return False
         End Try
 
@@ -375,7 +372,6 @@ Public Class int_pW_Data_Zeit
         Dim wkInvNetto As String
         Dim wkZeitDiff As String
         Dim daten As DataRow
-        Dim tab As DataTable = New DataTable
 
         dset = New DataSet
 
@@ -433,7 +429,6 @@ Public Class int_pW_Data_Zeit
                         daten(3) = frmMain.MakeDBMoney(daten(3))
                     End If
 
-                    wkHours = wkTimeDiff.TotalHours
                     ' checkInvoiceData writes fldBetrag into wkInvNetto, fldBrutto into wkBrutto
                     ' and fldTimeDiff into wkZeitDiff. True means this group already has a row.
                     If checkInvoiceData(wkDate, daten, wkInvNetto, wkBrutto, wkZeitDiff) = True Then
@@ -730,7 +725,6 @@ Public Class int_pW_Data_Zeit
         Call deleteWorkHeader(wkDate)
         Dim daten As DataRow
         Dim wkDiff As TimeSpan
-        Dim wkDiffText As String
         Dim wkDiffGesamt As String
         Dim wkDiffGesamtNew As TimeSpan
 
@@ -745,10 +739,8 @@ Public Class int_pW_Data_Zeit
             ' dset was just replaced, so Tables(0) is the table filled above.
             For Each daten In dset.Tables(0).Rows
                 wkDiff = TimeSpan.Parse(daten("fldTimeDiff").ToString)
-                wkDiffText = frm_Main.GetLocalMoney(wkDiff.TotalHours.ToString, False)
                 If checkWorkHeader(daten("fldFrom"), daten, wkDiffGesamt) = True Then
-                    wkDiffGesamtNew = TimeSpan.Parse(wkDiffGesamt.ToString)
-                    wkDiffGesamt = frm_Main.GetLocalMoney(wkDiffGesamtNew.TotalHours.ToString, False)
+                    wkDiffGesamtNew = TimeSpan.Parse(wkDiffGesamt)
                     ' Totals are stored as TimeSpan strings. 02:30:00 plus 01:15 gives 03:45:00,
                     ' and 20:00:00 plus 06:00 gives 1.02:00:00, which TimeSpan.Parse reads back.
                     wkDiffGesamtNew = wkDiffGesamtNew.Add(wkDiff)
