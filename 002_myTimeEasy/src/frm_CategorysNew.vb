@@ -110,7 +110,7 @@ Public Class frm_CategorysNew
 
         'Panel Optionen
 
-        mwLbl_ChoiceHeader.TextAlign = 2
+        mwLbl_ChoiceHeader.TextAlign = ContentAlignment.TopCenter
         cmdChoiceBack.Text = int_pW_LanguageText.getMessage("backButton")
         cmdChoiceNew.Text = int_pW_LanguageText.getMessage("newButton")
 
@@ -120,7 +120,7 @@ Public Class frm_CategorysNew
             Case 1
                 mwLbl_ChoiceHeader.Text = int_pW_LanguageText.getMessage("mwLbl_Choice_Work")
         End Select
-        mwLblb_new.TextAlign = 4
+        mwLblb_new.TextAlign = ContentAlignment.TopRight
 
 
         Select Case intCategoryIdx
@@ -132,9 +132,9 @@ Public Class frm_CategorysNew
                 mwLblb_new.Text = int_pW_LanguageText.getMessage("mwLbl_new_Work")
         End Select
 
-        mwLbl_InsertChoiceData.TextAlign = 2
+        mwLbl_InsertChoiceData.TextAlign = ContentAlignment.TopCenter
         mwLbl_OptionalChoiceData.Text = int_pW_LanguageText.getMessage("mwLbl_OptionalChoiceData")
-        mwLbl_OptionalChoiceData.TextAlign = 2
+        mwLbl_OptionalChoiceData.TextAlign = ContentAlignment.TopCenter
         dtlvWorkEdit.Items("fldStandard").Label = int_pW_LanguageText.getMessage("fldStandard")
         dtlvCustomerEdit.Items("fldStandard").Label = int_pW_LanguageText.getMessage("fldStandard")
         dtlvCustomerEdit.Items("fldLastName").Label = int_pW_LanguageText.getMessage("fldLastName")
@@ -844,8 +844,7 @@ Public Class frm_CategorysNew
     Private Function GetIcon(ByVal name As String) As Icon
         Dim cu As Assembly = Assembly.GetExecutingAssembly()
         Dim IconStream As Stream = cu.GetManifestResourceStream(cu.GetName().Name + "." + name + ".ico")
-        Dim icon As New Icon(IconStream)
-        Return icon
+        Return New Icon(IconStream)
     End Function
 
     ''' <summary>
@@ -1068,7 +1067,7 @@ Public Class frm_CategorysNew
     Public Function MakeDBMoney(ByVal Value As String) As String
         Dim OfficialMoney As String
 
-        OfficialMoney = Format$(Value, "General Number").ToString()
+        OfficialMoney = Format$(Value, "General Number")
         OfficialMoney = OfficialMoney.Replace(intDecimal, ".")
 
         Return OfficialMoney
@@ -1111,8 +1110,8 @@ Public Class frm_CategorysNew
     ''' Same one-character capitalisation rule for the last name field.
     ''' </summary>
     Private Sub dtlvCustomerEdit_ItemChanged(ByVal sender As System.Object, ByVal e As Resco.Controls.ItemEventArgs) Handles dtlvCustomerEdit.ItemChanged
-        If Me.dtlvCustomerEdit.Items("fldLastName").Text.ToString.Length = 1 Then
-            Me.dtlvCustomerEdit.Items("fldLastName").Text = Me.dtlvCustomerEdit.Items("fldLastName").Text.ToString.ToUpper
+        If Me.dtlvCustomerEdit.Items("fldLastName").Text.Length = 1 Then
+            Me.dtlvCustomerEdit.Items("fldLastName").Text = Me.dtlvCustomerEdit.Items("fldLastName").Text.ToUpper
         End If
     End Sub
 End Class
