@@ -24,18 +24,12 @@ Public Class frm_CategorysNew
 
     Friend imgLst_Icons As System.Windows.Forms.ImageList
     Dim activePanel As String
-    Dim activeButton As Integer
     Dim wkKeyText As String
     Dim wkNextKey As Integer
-    Dim pnlLocation As Point
     Dim pnlLocationEdit As Point
     Dim cmdLocationEdit As Point
-    Dim cmdLocationOutlook As Point
-    Dim pnlLocationOutlook As Point
     Dim swHelp As Boolean
     Dim wkEditKey As Integer
-    Dim cmdUpdateProject As String
-    Dim poomDset As DataSet
     ''' <summary>
     ''' Decides whether the confirm button and Closing call dataInsert or dataUpdate.
     ''' </summary>
@@ -569,7 +563,6 @@ Public Class frm_CategorysNew
         Dim cmdAction As SqlCeCommand
 
         wkOid = 0
-        wkStandard = 1
 
         wkStandard = cmdStandard.Tag
 
@@ -1044,9 +1037,6 @@ Public Class frm_CategorysNew
     Private Sub cmdChooseOutlook_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 
-        poomDset = New DataSet
-        Dim kontaktTable As DataTable = New DataTable
-        Dim appointmentTable As DataTable = New DataTable
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 
         inputPanel.Enabled = False
