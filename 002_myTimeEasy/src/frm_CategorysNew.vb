@@ -189,9 +189,9 @@ Public Class frm_CategorysNew
 
         advl_Choice.DataRows.Clear()
 
-        Dim rowHeader As New Resco.Controls.Row(0, 0, 0)
+        Dim listRow As New Resco.Controls.Row(0, 0, 0)
 
-        advl_Choice.DataRows.Insert(0, rowHeader)
+        advl_Choice.DataRows.Insert(0, listRow)
 
         advlTempIndex = 2
         advlSelTempIndex = 2
@@ -203,24 +203,24 @@ Public Class frm_CategorysNew
                     DR = readCmd.ExecuteReader
                     While DR.Read
                         counter = counter + 1
-                        rowHeader = New Resco.Controls.Row(advlTempIndex, advlSelTempIndex, 8)
-                        rowHeader.Item(0) = DR("fldKey")
-                        rowHeader.Item(2) = DR("fldCompanyName")
-                        rowHeader.Item(6) = 17
+                        listRow = New Resco.Controls.Row(advlTempIndex, advlSelTempIndex, 8)
+                        listRow.Item(0) = DR("fldKey")
+                        listRow.Item(2) = DR("fldCompanyName")
+                        listRow.Item(6) = 17
 
                         If DR("fldStandard") = True Then
-                            rowHeader.Item(5) = 6
+                            listRow.Item(5) = 6
                             ' If several rows carry the flag, the last one read in name order ends
                             ' up as the current default.
                             actCustomerKey = DR("fldKey")
                             actCustomerName = DR("fldCompanyName")
                         Else
-                            rowHeader.Item(5) = 5
+                            listRow.Item(5) = 5
                         End If
 
                         ' Inserting at counter keeps rows in query order directly after the header
                         ' at position 0.
-                        advl_Choice.DataRows.Insert(counter, rowHeader)
+                        advl_Choice.DataRows.Insert(counter, listRow)
                     End While
                     DR.Close()
                 Catch exc As SqlCeException
@@ -233,24 +233,24 @@ Public Class frm_CategorysNew
 
                     While DR.Read
                         counter = counter + 1
-                        rowHeader = New Resco.Controls.Row(advlTempIndex, advlSelTempIndex, 9)
-                        rowHeader.Item(0) = DR("fldKey")
-                        rowHeader.Item(2) = DR("fldPrjWork")
-                        rowHeader.Item(6) = -1
+                        listRow = New Resco.Controls.Row(advlTempIndex, advlSelTempIndex, 9)
+                        listRow.Item(0) = DR("fldKey")
+                        listRow.Item(2) = DR("fldPrjWork")
+                        listRow.Item(6) = -1
                         ' Column 7 is the rate (none stored reads as 0) and column 8 whether it is invoiced.
-                        If Not IsDBNull(DR("fldStdSatz")) Then rowHeader.Item(7) = DR("fldStdSatz")
-                        rowHeader.Item(8) = DR("fldRechnung")
+                        If Not IsDBNull(DR("fldStdSatz")) Then listRow.Item(7) = DR("fldStdSatz")
+                        listRow.Item(8) = DR("fldRechnung")
 
                         If DR("fldStandard") = True Then
-                            rowHeader.Item(5) = 6
+                            listRow.Item(5) = 6
                             actWorkKey = DR("fldKey")
                             actWorkName = DR("fldPrjWork")
-                            rowHeader.Item(6) = -1
+                            listRow.Item(6) = -1
                         Else
-                            rowHeader.Item(5) = 5
+                            listRow.Item(5) = 5
                         End If
 
-                        advl_Choice.DataRows.Insert(counter, rowHeader)
+                        advl_Choice.DataRows.Insert(counter, listRow)
                     End While
                     DR.Close()
                 Catch exc As SqlCeException
@@ -262,7 +262,7 @@ Public Class frm_CategorysNew
 
     Private Sub advl_Choice_CellClick(ByVal sender As Object, ByVal e As Resco.Controls.CellEventArgs) Handles advl_Choice.CellClick
 
-        Dim msg As System.Windows.Forms.DialogResult
+        Dim result As System.Windows.Forms.DialogResult
 
         ' Cell indices refer to tmplData16's cells. Cells 1 and 2 (icon, name) pick the entry, 3
         ' edits, 4 deletes, and 5 makes it the default.
@@ -289,9 +289,9 @@ Public Class frm_CategorysNew
                                 ' default row (6) is refused with msgDeleteErrorStd, so the
                                 ' default entry can never be removed from this list.
                                 If e.DataRow.Item(5) = 5 Then
-                                    msg = MessageBox.Show(msgDelMessage, msgDelHeader, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
+                                    result = MessageBox.Show(msgDelMessage, msgDelHeader, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
 
-                                    If msg = DialogResult.Yes Then
+                                    If result = DialogResult.Yes Then
                                         dataDelete(e.DataRow.Item(0))
                                         prepareChoice()
                                     End If
@@ -340,9 +340,9 @@ Public Class frm_CategorysNew
 
                             Case 4
                                 If e.DataRow.Item(5) = 5 Then
-                                    msg = MessageBox.Show(msgDelMessage, msgDelHeader, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
+                                    result = MessageBox.Show(msgDelMessage, msgDelHeader, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
 
-                                    If msg = DialogResult.Yes Then
+                                    If result = DialogResult.Yes Then
                                         dataDelete(e.DataRow.Item(0))
                                         prepareChoice()
                                     End If
@@ -373,7 +373,7 @@ Public Class frm_CategorysNew
     ''' default.
     ''' </summary>
     Public Sub resetStandard(ByVal tmpKey As Object)
-        Dim cmdUpdKunde As SqlCeCommand
+        Dim cmdUpdStandard As SqlCeCommand
         Dim OldVal As Integer
 
         OldVal = 0
@@ -383,32 +383,32 @@ Public Class frm_CategorysNew
         Select Case intCategoryIdx
             Case 0
                 Try
-                    cmdUpdKunde = New SqlCeCommand("Update tblKunden set fldStandard = '" & OldVal & "'where fldStandard = '" & NewVal & "'", DBaseHandling.conDatabase)
-                    cmdUpdKunde.ExecuteNonQuery()
+                    cmdUpdStandard = New SqlCeCommand("Update tblKunden set fldStandard = '" & OldVal & "'where fldStandard = '" & NewVal & "'", DBaseHandling.conDatabase)
+                    cmdUpdStandard.ExecuteNonQuery()
 
                 Catch exc As Exception
                     MessageBox.Show(exc.Message)
                 End Try
 
                 Try
-                    cmdUpdKunde = New SqlCeCommand("Update tblKunden set fldStandard = '" & NewVal & "'where fldKey = '" & tmpKey & "'", DBaseHandling.conDatabase)
-                    cmdUpdKunde.ExecuteNonQuery()
+                    cmdUpdStandard = New SqlCeCommand("Update tblKunden set fldStandard = '" & NewVal & "'where fldKey = '" & tmpKey & "'", DBaseHandling.conDatabase)
+                    cmdUpdStandard.ExecuteNonQuery()
 
                 Catch exc As Exception
                     MessageBox.Show(exc.Message)
                 End Try
             Case 1
                 Try
-                    cmdUpdKunde = New SqlCeCommand("Update tblProjectWork set fldStandard = '" & OldVal & "'where fldStandard = '" & NewVal & "'", DBaseHandling.conDatabase)
-                    cmdUpdKunde.ExecuteNonQuery()
+                    cmdUpdStandard = New SqlCeCommand("Update tblProjectWork set fldStandard = '" & OldVal & "'where fldStandard = '" & NewVal & "'", DBaseHandling.conDatabase)
+                    cmdUpdStandard.ExecuteNonQuery()
 
                 Catch exc As Exception
                     MessageBox.Show(exc.Message)
                 End Try
 
                 Try
-                    cmdUpdKunde = New SqlCeCommand("Update tblProjectWork set fldStandard = '" & NewVal & "'where fldKey = '" & tmpKey & "'", DBaseHandling.conDatabase)
-                    cmdUpdKunde.ExecuteNonQuery()
+                    cmdUpdStandard = New SqlCeCommand("Update tblProjectWork set fldStandard = '" & NewVal & "'where fldKey = '" & tmpKey & "'", DBaseHandling.conDatabase)
+                    cmdUpdStandard.ExecuteNonQuery()
 
                 Catch exc As Exception
                     MessageBox.Show(exc.Message)
@@ -423,20 +423,20 @@ Public Class frm_CategorysNew
     ''' this. A key that matches no row deletes nothing.
     ''' </summary>
     Public Sub dataDelete(ByVal tmpKey As Object)
-        Dim cmdKunde As SqlCeCommand
+        Dim cmdDelete As SqlCeCommand
 
         Select Case intCategoryIdx
             Case 0
                 Try
-                    cmdKunde = New SqlCeCommand("Delete tblKunden where fldKey = '" & tmpKey & "'", DBaseHandling.conDatabase)
-                    cmdKunde.ExecuteNonQuery()
+                    cmdDelete = New SqlCeCommand("Delete tblKunden where fldKey = '" & tmpKey & "'", DBaseHandling.conDatabase)
+                    cmdDelete.ExecuteNonQuery()
                 Catch exc As Exception
                     MessageBox.Show(exc.Message)
                 End Try
             Case 1
                 Try
-                    cmdKunde = New SqlCeCommand("Delete tblProjectWork where fldKey = '" & tmpKey & "'", DBaseHandling.conDatabase)
-                    cmdKunde.ExecuteNonQuery()
+                    cmdDelete = New SqlCeCommand("Delete tblProjectWork where fldKey = '" & tmpKey & "'", DBaseHandling.conDatabase)
+                    cmdDelete.ExecuteNonQuery()
                 Catch exc As Exception
                     MessageBox.Show(exc.Message)
                 End Try
