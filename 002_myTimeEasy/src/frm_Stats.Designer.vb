@@ -12,7 +12,7 @@ Partial Class frm_Stats
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
     Friend imgLst_Icons As System.Windows.Forms.ImageList
-    Friend WithEvents mwLbl_Settings As Mooseworks.MwLabel
+    Friend WithEvents mwLbl_Stats As Mooseworks.MwLabel
     Friend WithEvents tbar_Button1 As System.Windows.Forms.ToolBarButton
     Friend WithEvents tbar_Button2 As System.Windows.Forms.ToolBarButton
     Friend WithEvents tbar_Button3 As System.Windows.Forms.ToolBarButton
@@ -56,27 +56,27 @@ Partial Class frm_Stats
         Dim textCell47 As New Resco.Controls.TextCell
         Dim textCell48 As New Resco.Controls.TextCell
         Dim textCell49 As New Resco.Controls.TextCell
-        Me.mwLbl_Settings = New Mooseworks.MwLabel()
+        Me.mwLbl_Stats = New Mooseworks.MwLabel()
         Me.mainToolBar = New System.Windows.Forms.ToolBar()
         Me.dtlV_Statistics = New Resco.Controls.DetailView()
         Me.advL_Statistics = New Resco.Controls.AdvancedList()
         Me.cmdCreateStats = New OpenNETCF.Windows.Forms.ButtonEx()
         Me.pnlStatistics = New System.Windows.Forms.Panel()
         '
-        'mwLbl_Settings
+        'mwLbl_Stats
         '
-        Me.mwLbl_Settings.AutoSize = False
-        Me.mwLbl_Settings.BackColor = System.Drawing.Color.Gray
-        Me.mwLbl_Settings.BorderColor = System.Drawing.Color.Black
-        Me.mwLbl_Settings.BorderShadowColor = System.Drawing.Color.LightGray
-        Me.mwLbl_Settings.BorderSize = CType(1, Short)
-        Me.mwLbl_Settings.BorderStyle = System.Windows.Forms.BorderStyle.None
-        Me.mwLbl_Settings.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Bold)
-        Me.mwLbl_Settings.MaxLimit = 0
-        Me.mwLbl_Settings.MinLimit = 0
-        Me.mwLbl_Settings.Size = New System.Drawing.Size(240, 18)
-        Me.mwLbl_Settings.Tag = ""
-        Me.mwLbl_Settings.TextAlign = System.Drawing.ContentAlignment.TopLeft
+        Me.mwLbl_Stats.AutoSize = False
+        Me.mwLbl_Stats.BackColor = System.Drawing.Color.Gray
+        Me.mwLbl_Stats.BorderColor = System.Drawing.Color.Black
+        Me.mwLbl_Stats.BorderShadowColor = System.Drawing.Color.LightGray
+        Me.mwLbl_Stats.BorderSize = CType(1, Short)
+        Me.mwLbl_Stats.BorderStyle = System.Windows.Forms.BorderStyle.None
+        Me.mwLbl_Stats.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Bold)
+        Me.mwLbl_Stats.MaxLimit = 0
+        Me.mwLbl_Stats.MinLimit = 0
+        Me.mwLbl_Stats.Size = New System.Drawing.Size(240, 18)
+        Me.mwLbl_Stats.Tag = ""
+        Me.mwLbl_Stats.TextAlign = System.Drawing.ContentAlignment.TopLeft
         '
         'dtlV_Statistics
         '
@@ -298,7 +298,7 @@ Partial Class frm_Stats
         'pnlStatistics
         '
         Me.pnlStatistics.BackColor = System.Drawing.Color.Transparent
-        Me.pnlStatistics.Controls.Add(Me.mwLbl_Settings)
+        Me.pnlStatistics.Controls.Add(Me.mwLbl_Stats)
         Me.pnlStatistics.Controls.Add(Me.dtlV_Statistics)
         Me.pnlStatistics.Controls.Add(Me.cmdCreateStats)
         Me.pnlStatistics.Controls.Add(Me.advL_Statistics)

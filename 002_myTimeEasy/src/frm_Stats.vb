@@ -28,7 +28,7 @@ Public Class frm_Stats
 
     Private swtEnd As DialogResult
 
-    Private Sub frm_Settings_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frm_Stats_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         initializeForm()
         swtEnd = DialogResult.OK
         System.Windows.Forms.Cursor.Current = Cursors.Default
@@ -55,7 +55,7 @@ Public Class frm_Stats
 
     Private Sub setColor()
         Me.BackColor = retBackColor
-        mwLbl_Settings.BackColor = retTableHeaderColor
+        mwLbl_Stats.BackColor = retTableHeaderColor
 
         dtlV_Statistics.BackColor = retBackColor
         pnlStatistics.BackColor = retBackColor
@@ -72,8 +72,8 @@ Public Class frm_Stats
 
     Private Sub setText()
         Me.Text = int_pW_LanguageText.getMessage("Header")
-        mwLbl_Settings.Text = int_pW_LanguageText.getMessage("mwLbl_Stats")
-        mwLbl_Settings.TextAlign = ContentAlignment.TopCenter
+        mwLbl_Stats.Text = int_pW_LanguageText.getMessage("mwLbl_Stats")
+        mwLbl_Stats.TextAlign = ContentAlignment.TopCenter
         dtlV_Statistics.Items("fldCustomer").Label = int_pW_LanguageText.getMessage("dtlv_newTime_customer")
         dtlV_Statistics.Items("fldWork").Label = int_pW_LanguageText.getMessage("lblStatsActivity")
         dtlV_Statistics.Items("fldDate").Label = int_pW_LanguageText.getMessage("fldStatsJahr")
@@ -260,7 +260,7 @@ Public Class frm_Stats
         End Select
     End Sub
 
-    Private Sub frm_Settings_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+    Private Sub frm_Stats_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         If Me.swtEnd = DialogResult.OK Then
         Else
         End If
