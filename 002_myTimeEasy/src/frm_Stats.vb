@@ -283,7 +283,7 @@ Public Class frm_Stats
 
     ''' <summary>
     ''' Builds two queries with identical filters: string_sql totals per customer and activity, and
-    ''' string_sqltimeperDay totals per customer, activity, year and month. If a filter changes in
+    ''' string_sqltimeperMonth totals per customer, activity, year and month. If a filter changes in
     ''' one query, it must change in the other, or the month rows will not add up to their header.
     ''' </summary>
     Public Function createStatsTimesheet() As Boolean
@@ -292,7 +292,7 @@ Public Class frm_Stats
         Dim dread As SqlCeDataReader
 
         Dim string_sql As String
-        Dim string_sqltimeperDay As String
+        Dim string_sqltimeperMonth As String
 
         ' fldTimeDiff is read as "HH:MM". Characters 1-2 are summed as hours and characters 4-5 as
         ' minutes, separately, so the minutes total can exceed 59.
@@ -318,25 +318,25 @@ Public Class frm_Stats
         string_sql &= " GROUP BY fldCustomer, fldWork"
         string_sql &= " ORDER BY fldCustomer asc, fldWork asc"
 
-        string_sqltimeperDay = "SELECT fldCustomer, fldWork, DATEPART(year, fldFrom), DATEPART(month, fldFrom), SUM(CONVERT(INT, SUBSTRING(fldTimeDiff,1,2), 101)), SUM(CONVERT(INT, SUBSTRING(fldTimeDiff,4,2), 101)), SUM(fldNetto) FROM tblTimeSheet "
+        string_sqltimeperMonth = "SELECT fldCustomer, fldWork, DATEPART(year, fldFrom), DATEPART(month, fldFrom), SUM(CONVERT(INT, SUBSTRING(fldTimeDiff,1,2), 101)), SUM(CONVERT(INT, SUBSTRING(fldTimeDiff,4,2), 101)), SUM(fldNetto) FROM tblTimeSheet "
         If CType(dtlV_Statistics.Items("fldCustomer"), ItemComboBox).SelectedIndex <> 0 Then
-            string_sqltimeperDay &= "where fldCustomer = '" & Replace(dtlV_Statistics.Items("fldCustomer").Text, "'", "''") & "'"
+            string_sqltimeperMonth &= "where fldCustomer = '" & Replace(dtlV_Statistics.Items("fldCustomer").Text, "'", "''") & "'"
             If CType(dtlV_Statistics.Items("fldWork"), ItemComboBox).SelectedIndex <> 0 Then
-                string_sqltimeperDay &= "and fldWork = '" & Replace(dtlV_Statistics.Items("fldWork").Text, "'", "''") & "'"
+                string_sqltimeperMonth &= "and fldWork = '" & Replace(dtlV_Statistics.Items("fldWork").Text, "'", "''") & "'"
             End If
             If CType(dtlV_Statistics.Items("fldDate"), ItemComboBox).SelectedIndex <> 0 Then
-                string_sqltimeperDay &= "and DATEPART(year, fldfrom) = '" & Replace(dtlV_Statistics.Items("fldDate").Text, "'", "''") & "'"
+                string_sqltimeperMonth &= "and DATEPART(year, fldfrom) = '" & Replace(dtlV_Statistics.Items("fldDate").Text, "'", "''") & "'"
             End If
         ElseIf CType(dtlV_Statistics.Items("fldWork"), ItemComboBox).SelectedIndex <> 0 Then
-            string_sqltimeperDay &= "where fldWork = '" & Replace(dtlV_Statistics.Items("fldWork").Text, "'", "''") & "'"
+            string_sqltimeperMonth &= "where fldWork = '" & Replace(dtlV_Statistics.Items("fldWork").Text, "'", "''") & "'"
             If CType(dtlV_Statistics.Items("fldDate"), ItemComboBox).SelectedIndex <> 0 Then
-                string_sqltimeperDay &= "and DATEPART(year, fldfrom) = '" & Replace(dtlV_Statistics.Items("fldDate").Text, "'", "''") & "'"
+                string_sqltimeperMonth &= "and DATEPART(year, fldfrom) = '" & Replace(dtlV_Statistics.Items("fldDate").Text, "'", "''") & "'"
             End If
         ElseIf CType(dtlV_Statistics.Items("fldDate"), ItemComboBox).SelectedIndex <> 0 Then
-            string_sqltimeperDay &= "where DATEPART(year, fldfrom) = '" & Replace(dtlV_Statistics.Items("fldDate").Text, "'", "''") & "'"
+            string_sqltimeperMonth &= "where DATEPART(year, fldfrom) = '" & Replace(dtlV_Statistics.Items("fldDate").Text, "'", "''") & "'"
         End If
-        string_sqltimeperDay &= " GROUP BY fldCustomer, fldWork, DATEPART(year, fldFrom), DATEPART(month, fldFrom)"
-        string_sqltimeperDay &= " ORDER BY fldCustomer, fldWork, DATEPART(year, fldFrom) desc, DATEPART(month, fldFrom) desc"
+        string_sqltimeperMonth &= " GROUP BY fldCustomer, fldWork, DATEPART(year, fldFrom), DATEPART(month, fldFrom)"
+        string_sqltimeperMonth &= " ORDER BY fldCustomer, fldWork, DATEPART(year, fldFrom) desc, DATEPART(month, fldFrom) desc"
 
         Dim decFinanz As Decimal
         Dim decTime As Decimal
@@ -345,7 +345,7 @@ Public Class frm_Stats
         Dim decSTime As Decimal
 
         Try
-            cmd_SQL = New SqlCeCommand(string_sqltimeperDay, DBaseHandling.conDatabase)
+            cmd_SQL = New SqlCeCommand(string_sqltimeperMonth, DBaseHandling.conDatabase)
             dread = cmd_SQL.ExecuteReader
             ' Hole die untergeordneten Einträge
             While dread.Read()
@@ -374,7 +374,7 @@ Public Class frm_Stats
         End Try
 
         adp_SQL.Dispose()
-        adp_SQL = New SqlCeDataAdapter(string_sqltimeperDay, DBaseHandling.conDatabase)
+        adp_SQL = New SqlCeDataAdapter(string_sqltimeperMonth, DBaseHandling.conDatabase)
         adp_SQL.Fill(dset, "tblStatistics")
         ' Both columns are added together on the first run. On later runs the first Add fails, and
         ' the second is not needed.
