@@ -884,7 +884,7 @@ Public Class frm_CategorysNew
         toolBar_Control.BringToFront()
     End Sub
 
-    Private Sub ToolBar1_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles toolBar_Control.ButtonClick
+    Private Sub toolBar_Control_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles toolBar_Control.ButtonClick
         Select Case activePanel
             Case "pnlChoice"
                 Select Case toolBar_Control.Buttons.IndexOf(e.Button)
