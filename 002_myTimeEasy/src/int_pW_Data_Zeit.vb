@@ -20,7 +20,6 @@ Public Class int_pW_Data_Zeit
     Dim cmdSQL As SqlCeCommand
     Dim dtr As SqlCeDataReader
     Dim frmError As New frm_errorDisplay
-    Dim frmTime As frm_TimesheetNew
     Dim int_pW_Plan As New int_pW_Data_Plan
     Dim wkTotal As TimeSpan
     Dim wkDiff As TimeSpan
@@ -182,7 +181,6 @@ Public Class int_pW_Data_Zeit
     ''' unchanged. A database error also returns wkDate unchanged.
     ''' </summary>
     Public Function checkLastDay(ByVal wkDate As Date) As Date
-        Dim anzRec As Integer = 0
         Dim newDate As Date
         Try
             ' Seven characters (yyyy-MM) compare the whole month of wkDate.
@@ -225,7 +223,6 @@ Public Class int_pW_Data_Zeit
             cmdSQL = New SqlCeCommand(sSQL, DBaseHandling.conDatabase)
             wkNettoGes = cmdSQL.ExecuteScalar.ToString
         Catch ex As Exception
-            wkNettoGes = "0"
             Return False
         End Try
 
@@ -368,14 +365,13 @@ Public Class int_pW_Data_Zeit
         wkDate = Date.Parse(wkDate.Year & "-" & wkDate.Month & "-" & wkDate.Day)
 
         Dim wkTimeDiff As TimeSpan
-        Dim wkBetrag As Decimal
-        Dim wkNetto As String = "0"
+        Dim wkHours As Decimal
         Dim wkBrutto As String = "0"
-        Dim wkMwSt As String
+        Dim wkMwSt As String = "0"
+        Dim wkBetrag As String
         Dim wkInvNetto As String
         Dim wkZeitDiff As String
         Dim daten As DataRow
-        Dim tab As DataTable = New DataTable
 
         dset = New DataSet
 
@@ -417,7 +413,7 @@ Public Class int_pW_Data_Zeit
                         ' The amount is rate times hours. For 7:30 at a rate of 80 this gives 7.5
                         ' h and 600, and afterwards column 4 holds the amount and column 3 the
                         ' hours as a decimal number.
-                        wkMwSt = CDbl(frm_Main.GetLocalMoney(daten(4), False)) * _
+                        wkBetrag = CDbl(frm_Main.GetLocalMoney(daten(4), False)) * _
                             CDbl(frm_Main.GetLocalMoney(wkTimeDiff.TotalHours.ToString, False))
 
                         daten(4) = CDbl(frm_Main.GetLocalMoney(daten(4), False)) * _
@@ -429,33 +425,29 @@ Public Class int_pW_Data_Zeit
                     Else
                         daten(3) = (frm_Main.GetLocalMoney(wkTimeDiff.TotalHours.ToString, False))
                         daten(4) = frmMain.MakeDBMoney("0")
-                        wkMwSt = "0"
+                        wkBetrag = "0"
                         daten(3) = frmMain.MakeDBMoney(daten(3))
                     End If
 
-                    wkBetrag = wkTimeDiff.TotalHours
-                    ' By position, checkInvoiceData writes fldBetrag into wkInvNetto, fldBrutto
-                    ' into wkNetto and fldTimeDiff into wkZeitDiff. True means this group already
-                    ' has a row.
-                    If checkInvoiceData(wkDate, daten, wkInvNetto, wkNetto, wkZeitDiff) = True Then
+                    ' checkInvoiceData writes fldBetrag into wkInvNetto, fldBrutto into wkBrutto
+                    ' and fldTimeDiff into wkZeitDiff. True means this group already has a row.
+                    If checkInvoiceData(wkDate, daten, wkInvNetto, wkBrutto, wkZeitDiff) = True Then
                         ' Adds this entry's hours to the hours stored so far. A stored 3.5 plus an
                         ' entry of 2:15 gives 5.75.
-                        wkBetrag = Decimal.Parse(frm_Main.GetLocalMoney(wkZeitDiff, False)) + wkTimeDiff.TotalHours
-                        daten(3) = frmMain.MakeDBMoney(wkBetrag)
+                        wkHours = Decimal.Parse(frm_Main.GetLocalMoney(wkZeitDiff, False)) + wkTimeDiff.TotalHours
+                        daten(3) = frmMain.MakeDBMoney(wkHours)
+                        wkMwSt = 0
                         wkBrutto = 0
-                        wkNetto = 0
                         ' The group's stored amount (wkInvNetto) plus this entry's rate times
                         ' hours. A stored 600.00 plus 2:15 at 80 gives 780.
-                        wkMwSt = frmMain.MakeDBMoney(CDec(frm_Main.GetLocalMoney(wkInvNetto, False)) + CDec(wkMwSt))
-                        Call updateInvoiceData(wkDate, daten, wkBrutto, wkNetto, wkMwSt)
+                        wkBetrag = frmMain.MakeDBMoney(CDec(frm_Main.GetLocalMoney(wkInvNetto, False)) + CDec(wkBetrag))
+                        Call updateInvoiceData(wkDate, daten, wkMwSt, wkBrutto, wkBetrag)
                     Else
-                        wkBrutto = frmMain.MakeDBMoney(wkBrutto)
-                        wkNetto = frmMain.MakeDBMoney(wkNetto)
-                        If wkMwSt = Nothing Then wkMwSt = "0"
                         wkMwSt = frmMain.MakeDBMoney(wkMwSt)
-                        ' By position, wkBrutto goes to fldMwSt, wkNetto goes to fldBrutto, and
-                        ' wkMwSt (rate times hours) goes to fldBetrag.
-                        Call insertInvoiceData(wkDate, daten, wkBrutto, wkNetto, wkMwSt)
+                        wkBrutto = frmMain.MakeDBMoney(wkBrutto)
+                        If wkBetrag = Nothing Then wkBetrag = "0"
+                        wkBetrag = frmMain.MakeDBMoney(wkBetrag)
+                        Call insertInvoiceData(wkDate, daten, wkMwSt, wkBrutto, wkBetrag)
                     End If
                 End If
             Next
@@ -733,7 +725,6 @@ Public Class int_pW_Data_Zeit
         Call deleteWorkHeader(wkDate)
         Dim daten As DataRow
         Dim wkDiff As TimeSpan
-        Dim wkDiffText As String
         Dim wkDiffGesamt As String
         Dim wkDiffGesamtNew As TimeSpan
 
@@ -748,10 +739,8 @@ Public Class int_pW_Data_Zeit
             ' dset was just replaced, so Tables(0) is the table filled above.
             For Each daten In dset.Tables(0).Rows
                 wkDiff = TimeSpan.Parse(daten("fldTimeDiff").ToString)
-                wkDiffText = frm_Main.GetLocalMoney(wkDiff.TotalHours.ToString, False)
                 If checkWorkHeader(daten("fldFrom"), daten, wkDiffGesamt) = True Then
-                    wkDiffGesamtNew = TimeSpan.Parse(wkDiffGesamt.ToString)
-                    wkDiffGesamt = frm_Main.GetLocalMoney(wkDiffGesamtNew.TotalHours.ToString, False)
+                    wkDiffGesamtNew = TimeSpan.Parse(wkDiffGesamt)
                     ' Totals are stored as TimeSpan strings. 02:30:00 plus 01:15 gives 03:45:00,
                     ' and 20:00:00 plus 06:00 gives 1.02:00:00, which TimeSpan.Parse reads back.
                     wkDiffGesamtNew = wkDiffGesamtNew.Add(wkDiff)
